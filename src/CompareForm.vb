@@ -505,7 +505,7 @@ LoadNextObject:
             ' hex. The relay is made 1-based. For example, "0019" "02" "0003" gives 25, 2 and 4.
             If istr.Length > 11 Then
 
-                Dim ObjNum As Long = Strings.Val("&h" + Strings.Mid(istr, 1, 4))
+                Dim ObjNum As Long = Val("&h" + Strings.Mid(istr, 1, 4))
                 Dim frobj As String = ""
                 Dim Bnum As Integer = Val("&h" + Strings.Mid(istr, 5, 2))
                 Dim RNum As Integer = CInt(Val("&h" + Strings.Mid(istr, 7, 4)) + 1)

@@ -1,0 +1,134 @@
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs test code on one UI thread with a message loop, as the program's own thread would, and
+''' answers the message boxes and MyMsgForm dialogs that the program shows, recording their text.
+''' </summary>
+Public Module Ui
+    Private UiThread As Thread
+    Private Marshal As Control
+    Private WithEvents AnswerTimer As System.Windows.Forms.Timer
+    ''' <summary>
+    ''' Answers for the next message boxes, in order; OK when none is queued.
+    ''' </summary>
+    Public ReadOnly Answers As New Queue(Of DialogResult)
+    ''' <summary>
+    ''' Buttons (1 to 3) to press on the next MyMsgForm dialogs, in order.
+    ''' </summary>
+    Public ReadOnly MyMsgAnswers As New Queue(Of Integer)
+    ''' <summary>
+    ''' Every message box's caption and text as "caption|text", and every MyMsgForm's text.
+    ''' </summary>
+    Public ReadOnly Messages As New List(Of String)
+
+    Private Sub Start()
+        If UiThread IsNot Nothing Then Exit Sub
+        Dim Ready As New ManualResetEvent(False)
+        UiThread = New Thread(Sub()
+                                  Marshal = New Control()
+                                  Marshal.CreateControl()
+                                  Dim h = Marshal.Handle
+                                  AnswerTimer = New System.Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
+                                  Ready.Set()
+                                  Application.Run()
+                              End Sub)
+        UiThread.SetApartmentState(ApartmentState.STA)
+        UiThread.IsBackground = True
+        UiThread.Start()
+        Ready.WaitOne()
+    End Sub
+
+    ''' <summary>
+    ''' Runs Action on the UI thread and waits for it; its exception comes back to the caller.
+    ''' </summary>
+    Public Sub Run(ByVal Action As Action)
+        Start()
+        Dim Failure As Exception = Nothing
+        Marshal.Invoke(Sub()
+                           Try
+                               Action()
+                           Catch ex As Exception
+                               Failure = ex
+                           End Try
+                       End Sub)
+        If Failure IsNot Nothing Then Throw New Exception("On the UI thread: " & Failure.Message, Failure)
+    End Sub
+
+    Public Function Run(Of T)(ByVal Func As Func(Of T)) As T
+        Dim Result As T
+        Run(Sub() Result = Func())
+        Return Result
+    End Function
+
+    Private Sub AnswerTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles AnswerTimer.Tick
+        For Each OpenForm As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            If OpenForm.GetType().Name = "MessageBoxForm" AndAlso OpenForm.Visible Then
+                Dim Text = CStr(OpenForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(OpenForm))
+                Messages.Add(OpenForm.Text & "|" & Text)
+                OpenForm.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
+            ElseIf TypeOf OpenForm Is BacnetConfigurator.MyMsgForm AndAlso OpenForm.Modal AndAlso OpenForm.Visible Then
+                Dim Dialog = DirectCast(OpenForm, BacnetConfigurator.MyMsgForm)
+                Messages.Add(Dialog.Text & "|" & Dialog.MsgText)
+                Select Case If(MyMsgAnswers.Count > 0, MyMsgAnswers.Dequeue(), 1)
+                    Case 1 : Dialog.Button1.PerformClick()
+                    Case 2 : Dialog.Button2.PerformClick()
+                    Case Else : Dialog.Button3.PerformClick()
+                End Select
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The program's main window, its default instance on the UI thread, shown once.
+    ''' </summary>
+    Public Function MainWindow() As BacnetConfigurator.frm_Config
+        Dim Window = BacnetConfigurator.My.MyProject.Forms.frm_Config
+        If Not Window.Visible Then Window.Show()
+        Return Window
+    End Function
+
+    ''' <summary>
+    ''' Calls a handler or routine of the program that is not public, by name.
+    ''' </summary>
+    Public Function CallPrivate(ByVal Target As Object, ByVal Name As String, ParamArray Arguments() As Object) As Object
+        Dim Method = Target.GetType().GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
+        Try
+            Return Method.Invoke(Target, Arguments)
+        Catch ex As TargetInvocationException
+            Throw ex.InnerException
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Types Keys into Box as a person would: each key goes through the box's KeyPress handlers
+    ''' and lands only when none of them handles it.
+    ''' </summary>
+    Public Sub TypeInto(ByVal Box As TextBox, ByVal Keys As String)
+        Dim OnKeyPress = GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance)
+        For Each Key As Char In Keys
+            Dim Press As New KeyPressEventArgs(Key)
+            OnKeyPress.Invoke(Box, New Object() {Press})
+            If Not Press.Handled Then
+                If Key = ChrW(8) Then
+                    If Box.Text.Length > 0 Then Box.Text = Box.Text.Substring(0, Box.Text.Length - 1)
+                Else
+                    Box.Text &= Key
+                End If
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Pumps the UI thread's messages for the given time.
+    ''' </summary>
+    Public Sub Pump(ByVal Milliseconds As Integer)
+        Dim Until = DateTime.Now.AddMilliseconds(Milliseconds)
+        Do While DateTime.Now < Until
+            Application.DoEvents()
+            Thread.Sleep(5)
+        Loop
+    End Sub
+End Module
