@@ -119,6 +119,9 @@ Partial Public Class frm_Config
         Label17.Visible = MVal
         Panel4.Enabled = MVal
         Panel4.Visible = MVal
+        GetNet.Visible = MVal
+        sendnet.Enabled = MVal
+        sendnet.Visible = MVal
     End Sub
 
     Private Sub decodeBACnetREAD(ByVal stringBACnet As Object)
@@ -445,6 +448,7 @@ Partial Public Class frm_Config
                     Case Else
                         btnWrite.Enabled = False
                 End Select
+                Me.Close()
             ElseIf myresult = System.Windows.Forms.DialogResult.Cancel Then
                 ' Cancel restores every field, return address and setup-flag checkbox from the
                 ' last values read before closing.

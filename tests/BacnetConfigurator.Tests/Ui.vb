@@ -132,3 +132,38 @@ Public Module Ui
         Loop
     End Sub
 End Module
+
+''' <summary>
+''' The card stand-in of stubs/, started in the test process on 127.0.0.2:47808 from its settings
+''' file and the given overrides; a new one for each test that asks.
+''' </summary>
+Public Module TestCard
+    Private Current As CardStandIn.Card
+
+    Public Function Start(ParamArray Settings() As String) As CardStandIn.Card
+        If Current IsNot Nothing Then Current.Stop()
+        Current = New CardStandIn.Card()
+        For Each Line In IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CardStandIn.settings"))
+            Current.SetValue(Line)
+        Next
+        For Each Line In Settings
+            Current.SetValue(Line)
+        Next
+        Current.Start()
+        Return Current
+    End Function
+
+    ''' <summary>
+    ''' Points the main window at the stand-in and connects, as a technician would.
+    ''' </summary>
+    Public Function Connect(ByVal Window As BacnetConfigurator.frm_Config, Optional ByVal LastOctet As String = "2") As BacnetConfigurator.frm_Config
+        Window.txtIP_1.Text = "127"
+        Window.txtIP_2.Text = "0"
+        Window.txtIP_3.Text = "0"
+        Window.txtIP_4.Text = LastOctet
+        Window.txtPort.Text = ""
+        Window.txtPort.Text = "47808"
+        Window.btnReadBACnet.PerformClick()
+        Return Window
+    End Function
+End Module
