@@ -201,6 +201,7 @@ Partial Public Class frm_Config
             Dim w1 As New WaitClass 'assign wait object and parameters
             If MyVerNumber > 114 Then
                 Call GetSubNetString()
+                LastSubnetMask.Text = CheckSubNetMask
                 With w1
                     .TimerInterval = 100
                     .TimerModal = True
@@ -218,6 +219,7 @@ Partial Public Class frm_Config
                     Panel5.Visible = False
                 End If
                 Call GetMyIPString()
+                LastIPMask.Text = CheckIPMask
                 With w1
                     .TimerInterval = 100
                     .TimerModal = True

@@ -42,6 +42,11 @@ Public Class CardSettingsTests
                    Assert.Equal(WithIPMask, Window.Panel5.Visible)
                    Assert.Equal({"192", "168", "7", "9"}, {Window.IP4.Text, Window.IP3.Text, Window.IP2.Text, Window.IP1.Text})
                    Assert.Equal("Write 9.3 +", Window.btnWrite.Text)
+                   ' Unedited network values leave nothing to write.
+                   Ui.CallPrivate(Window, "Check_Write_Button")
+                   Assert.False(Window.btnWrite.Enabled)
+                   Window.SubNet3.Text = "254"
+                   Assert.True(Window.btnWrite.Enabled)
                End Sub)
     End Sub
 
@@ -104,6 +109,25 @@ Public Class CardSettingsTests
         Assert.Equal("10.1.2.3", Card.ReturnIP)
         Assert.Equal(8, Card.SetupFlag)
         Assert.True(Card.Resets >= 2)
+    End Sub
+
+    <Fact>
+    Public Sub WriteSendsTheNetworkValuesOfA123CardAndReadsEachBack()
+        Dim Card = TestCard.Start("version=123", "subnet=255.255.255.0", "ipmask=192.168.1.50", "netflag=0", "netnumber=1", "skip=0")
+        Ui.Messages.Clear()
+        Ui.Run(Sub()
+                   Dim Window = TestCard.Connect(Ui.MainWindow())
+                   Ui.Messages.Clear()
+                   Window.SubNet3.Text = "240"
+                   Window.IP1.Text = "60"
+                   Window.UseNet.Checked = True
+                   Window.NetNumber.Text = "4660"
+                   Window.SkipVIDError.Checked = True
+                   Window.btnWrite.PerformClick()
+               End Sub)
+        Assert.Equal({"255.240.255.0", "192.168.1.60", "1", "4660", "1"}, {Card.SubnetMask, Card.IPMask, Card.NetFlag.ToString, Card.NetNumber.ToString, Card.SkipFlag.ToString})
+        Assert.Single(Ui.Messages.Where(Function(m) m.EndsWith("|Successfully Wrote Parameters")))
+        Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("did not Upload"))
     End Sub
 
     <Fact>
