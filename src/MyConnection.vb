@@ -346,7 +346,8 @@ Module MyConnectionModule
         ProxyApplicationString = Istr
         If ReadFlag = True Then
             Dim k As Boolean
-            k = BacTest.GetBacnetString(ProxyApplicationString, True)
+            ' Decoded on the thread that owns the windows, as a default form instance is per thread.
+            k = Application.OpenForms("frm_Config").Invoke(Function() BacTest.GetBacnetString(ProxyApplicationString, True))
         End If
         If DownLoadStringsFlag = True Then  'this is set up in repspo and used exclusively to get menu strings for frmApplicationMenu
             RaiseEvent StringStream(Istr)

@@ -14,6 +14,30 @@ Public Class Card
         Public Name As String
     End Class
 
+    ''' <summary>
+    ''' An object of the card's online table, as BACnet shows it.
+    ''' </summary>
+    Public Class OnlineObject
+        Public ObjectType As Integer
+        Public Instance As Long
+        Public Name As String
+        ''' <summary>
+        ''' Present_Value's priority array, priorities 1 to 16 at 0 to 15; Nothing where no value
+        ''' is commanded, so the relinquish default 0 shows.
+        ''' </summary>
+        Public Priorities(15) As Single?
+
+        Public ReadOnly Property PresentValue As Single
+            Get
+                For Each Value In Priorities
+                    If Value.HasValue Then Return Value.Value
+                Next
+                Return 0
+            End Get
+        End Property
+    End Class
+
+    Public Const DeviceType As Integer = 8
     Public Address As String = "127.0.0.2"
     Public Port As Integer = 47808
     Public DeviceNumber As Long
@@ -29,6 +53,7 @@ Public Class Card
     Public SkipFlag As Integer
     Public VendorID As Integer
     Public Bus As New List(Of BusObject)
+    Public Online As New List(Of OnlineObject)
     ''' <summary>
     ''' Every datagram received, as Latin-1 text, and every reset.
     ''' </summary>
@@ -70,6 +95,7 @@ Public Class Card
     End Sub
 
     Public Sub Start()
+        If Online.Count = 0 Then Online = Bus.Select(AddressOf ToOnline).ToList()
         Socket = New UdpClient()
         Socket.Client.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)
         Socket.Client.Bind(New IPEndPoint(IPAddress.Parse(Address), Port))
@@ -109,6 +135,10 @@ Public Class Card
         Dim Text As String = Latin1.GetString(Request)
         Dim Reply As String = Nothing
         If Text.StartsWith("EDITLCD" & vbCr) Then Reply = AnswerConfiguration(Text.Substring(8))
+        If Request.Length > 6 AndAlso Request(0) = &H81 Then
+            Dim Frame() As Byte = AnswerBacnet(Request)
+            If Frame IsNot Nothing Then Replies.Add(Frame)
+        End If
         If Reply IsNot Nothing Then Replies.Add(Latin1.GetBytes(Reply))
         Return Replies
     End Function
@@ -203,6 +233,225 @@ Public Class Card
                 Return "OK"
         End Select
         Return Nothing
+    End Function
+#End Region
+
+#Region "BACnet/IP"
+    ''' <summary>
+    ''' The BACnet object type of a bus point, by its raw number.
+    ''' </summary>
+    Public Shared Function TypeOfRaw(ByVal Raw As Integer) As Integer
+        If Raw >= 1017 AndAlso Raw < 1525 Then Return 1
+        If Raw >= 1525 AndAlso Raw < 2541 Then Return 0
+        Return 4
+    End Function
+
+    Private Function ToOnline(ByVal Point As BusObject) As OnlineObject
+        Return New OnlineObject With {.ObjectType = TypeOfRaw(Point.Raw), .Instance = Point.Raw + BaseNumber, .Name = Point.Name}
+    End Function
+
+    Private ReadOnly Property DeviceIdentifier As Long
+        Get
+            Return (CLng(DeviceType) << 22) Or DeviceNumber
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The Object_List: the online table, then, from version 100 on, the device itself.
+    ''' </summary>
+    Private Function ObjectList() As List(Of Long)
+        Dim List = Online.Select(Function(o) (CLng(o.ObjectType) << 22) Or o.Instance).ToList()
+        If VersionNumber >= 100 Then List.Add(DeviceIdentifier)
+        Return List
+    End Function
+
+    Private Shared Function Unsigned(ByVal TagByte As Integer, ByVal Value As Long) As Byte()
+        Dim Bytes As New List(Of Byte)
+        Do
+            Bytes.Insert(0, CByte(Value And 255))
+            Value >>= 8
+        Loop While Value > 0
+        Bytes.Insert(0, CByte(TagByte Or Bytes.Count))
+        Return Bytes.ToArray()
+    End Function
+
+    Private Shared Function ObjectIdentifier(ByVal TagByte As Integer, ByVal Value As Long) As Byte()
+        Return {CByte(TagByte), CByte((Value >> 24) And 255), CByte((Value >> 16) And 255), CByte((Value >> 8) And 255), CByte(Value And 255)}
+    End Function
+
+    Private Shared Function CharacterString(ByVal Text As String) As Byte()
+        Dim Bytes As New List(Of Byte) From {&H75, CByte(Text.Length + 1), 0}
+        Bytes.AddRange(Latin1.GetBytes(Text))
+        Return Bytes.ToArray()
+    End Function
+
+    Private Shared Function Real(ByVal Value As Single) As Byte()
+        Dim Bytes() As Byte = BitConverter.GetBytes(Value)
+        Array.Reverse(Bytes)
+        Return New Byte() {&H44}.Concat(Bytes).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Reads the unsigned value of a tag at p and moves p past it.
+    ''' </summary>
+    Private Shared Function ReadUnsigned(ByVal Frame() As Byte, ByRef p As Integer) As Long
+        Dim Length As Integer = Frame(p) And 7
+        Dim Value As Long = 0
+        For i = 1 To Length
+            Value = (Value << 8) Or Frame(p + i)
+        Next
+        p += 1 + Length
+        Return Value
+    End Function
+
+    Private Shared Function ReadIdentifier(ByVal Frame() As Byte, ByVal p As Integer) As Long
+        Return (CLng(Frame(p + 1)) << 24) Or (CLng(Frame(p + 2)) << 16) Or (CLng(Frame(p + 3)) << 8) Or Frame(p + 4)
+    End Function
+
+    ''' <summary>
+    ''' Answers one BACnet/IP frame: Who-Is, ReadProperty and WriteProperty; Reject for the other
+    ''' confirmed services; nothing for unconfirmed ones it does not serve, I-Am among them.
+    ''' </summary>
+    Private Function AnswerBacnet(ByVal Request() As Byte) As Byte()
+        If Request(4) <> 1 Then Return Nothing
+        Dim Control As Integer = Request(5)
+        Dim p As Integer = 6
+        Dim Route() As Byte = Nothing
+        If (Control And &H20) <> 0 Then p += 3 + Request(p + 2)
+        If (Control And &H8) <> 0 Then
+            ' The reply goes back to the source network and address.
+            Route = Request.Skip(p).Take(3 + Request(p + 2)).ToArray()
+            p += 3 + Request(p + 2)
+        End If
+        If (Control And &H20) <> 0 Then p += 1
+        Dim Apdu() As Byte = Nothing
+        Select Case Request(p) And &HF0
+            Case &H10
+                If Request(p + 1) = 8 Then Apdu = AnswerWhoIs(Request, p + 2)
+            Case &H0
+                Dim InvokeID As Byte = Request(p + 2)
+                Select Case Request(p + 3)
+                    Case &HC : Apdu = AnswerReadProperty(Request, p + 4, InvokeID)
+                    Case &HF : Apdu = AnswerWriteProperty(Request, p + 4, InvokeID)
+                    Case Else : Apdu = {&H60, InvokeID, 9}
+                End Select
+        End Select
+        If Apdu Is Nothing Then Return Nothing
+        Dim Frame As New List(Of Byte) From {&H81, &HA, 0, 0, 1}
+        If Route Is Nothing Then
+            Frame.Add(0)
+        Else
+            Frame.Add(&H20)
+            Frame.AddRange(Route)
+            Frame.Add(&HFF)
+        End If
+        Frame.AddRange(Apdu)
+        Frame(2) = CByte(Frame.Count >> 8)
+        Frame(3) = CByte(Frame.Count And 255)
+        Return Frame.ToArray()
+    End Function
+
+    Private Function AnswerWhoIs(ByVal Request() As Byte, ByVal p As Integer) As Byte()
+        If p < Request.Length Then
+            Dim Low As Long = ReadUnsigned(Request, p)
+            Dim High As Long = ReadUnsigned(Request, p)
+            If DeviceNumber < Low OrElse DeviceNumber > High Then Return Nothing
+        End If
+        Dim IAm As New List(Of Byte) From {&H10, 0}
+        IAm.AddRange(ObjectIdentifier(&HC4, DeviceIdentifier))
+        IAm.AddRange(Unsigned(&H20, 1476))
+        IAm.AddRange({&H91, 3})
+        IAm.AddRange(Unsigned(&H20, VendorID))
+        Return IAm.ToArray()
+    End Function
+
+    Private Shared Function ErrorApdu(ByVal InvokeID As Byte, ByVal Service As Byte, ByVal ErrorClass As Byte, ByVal ErrorCode As Byte) As Byte()
+        Return {&H50, InvokeID, Service, &H91, ErrorClass, &H91, ErrorCode}
+    End Function
+
+    ''' <summary>
+    ''' The object a request names: Nothing for the device itself; Found is False when the card
+    ''' has no such object.
+    ''' </summary>
+    Private Function FindObject(ByVal Identifier As Long, ByRef Found As Boolean) As OnlineObject
+        Found = True
+        If Identifier = DeviceIdentifier Then Return Nothing
+        Dim Match = Online.FirstOrDefault(Function(o) ((CLng(o.ObjectType) << 22) Or o.Instance) = Identifier)
+        Found = Match IsNot Nothing
+        Return Match
+    End Function
+
+    Private Function AnswerReadProperty(ByVal Request() As Byte, ByVal p As Integer, ByVal InvokeID As Byte) As Byte()
+        Dim Identifier As Long = ReadIdentifier(Request, p)
+        p += 5
+        Dim PropertyID As Integer = CInt(ReadUnsigned(Request, p))
+        Dim Index As Long = -1
+        If p < Request.Length AndAlso (Request(p) And &HF8) = &H28 Then Index = ReadUnsigned(Request, p)
+        Dim Found As Boolean
+        Dim Target = FindObject(Identifier, Found)
+        If Not Found Then Return ErrorApdu(InvokeID, &HC, 1, 31)
+        Dim Value() As Byte = Nothing
+        If Target Is Nothing Then
+            Select Case PropertyID
+                Case 77 : Value = CharacterString(DeviceName.Trim())
+                Case 112 : Value = {&H91, 0}
+                Case 76
+                    Dim List = ObjectList()
+                    If Index = 0 Then
+                        Value = Unsigned(&H20, List.Count)
+                    ElseIf Index > 0 AndAlso Index <= List.Count Then
+                        Value = ObjectIdentifier(&HC4, List(CInt(Index) - 1))
+                    Else
+                        Return ErrorApdu(InvokeID, &HC, 2, 42)
+                    End If
+            End Select
+        Else
+            Select Case PropertyID
+                Case 77 : Value = CharacterString(Target.Name)
+                Case 85
+                    If Target.ObjectType = 4 Then
+                        Value = {&H91, CByte(If(Target.PresentValue <> 0, 1, 0))}
+                    Else
+                        Value = Real(Target.PresentValue)
+                    End If
+            End Select
+        End If
+        If Value Is Nothing Then Return ErrorApdu(InvokeID, &HC, 2, 32)
+        Dim Ack As New List(Of Byte) From {&H30, InvokeID, &HC}
+        Ack.AddRange(ObjectIdentifier(&HC, Identifier))
+        Ack.AddRange(Unsigned(&H18, PropertyID))
+        If Index >= 0 Then Ack.AddRange(Unsigned(&H28, Index))
+        Ack.Add(&H3E)
+        Ack.AddRange(Value)
+        Ack.Add(&H3F)
+        Return Ack.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Present_Value of binary and analog outputs at a priority; NULL releases that priority.
+    ''' </summary>
+    Private Function AnswerWriteProperty(ByVal Request() As Byte, ByVal p As Integer, ByVal InvokeID As Byte) As Byte()
+        Dim Identifier As Long = ReadIdentifier(Request, p)
+        p += 5
+        Dim PropertyID As Integer = CInt(ReadUnsigned(Request, p))
+        Dim Found As Boolean
+        Dim Target = FindObject(Identifier, Found)
+        If Not Found Then Return ErrorApdu(InvokeID, &HF, 1, 31)
+        If PropertyID <> 85 OrElse Target Is Nothing OrElse Target.ObjectType = 0 Then Return ErrorApdu(InvokeID, &HF, 2, 40)
+        p += 1
+        Dim Value As Single? = Nothing
+        Select Case Request(p) >> 4
+            Case 0 : p += 1
+            Case 4
+                Value = BitConverter.ToSingle(Request.Skip(p + 1).Take(4).Reverse().ToArray(), 0)
+                p += 5
+            Case Else : Value = ReadUnsigned(Request, p)
+        End Select
+        p += 1
+        Dim Priority As Integer = 16
+        If p < Request.Length AndAlso Request(p) = &H49 Then Priority = CInt(ReadUnsigned(Request, p))
+        Target.Priorities(Priority - 1) = Value
+        Return {&H20, InvokeID, &HF}
     End Function
 #End Region
 
