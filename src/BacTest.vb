@@ -907,6 +907,7 @@ Public Class BacTest
         Try
             ' CreateText replaces any earlier file.
             Dim savefile As System.IO.StreamWriter = System.IO.File.CreateText("BacnetSettings.txt")
+            savefile.NewLine = vbCrLf
             savefile.WriteLine("[IP] = " & IP.Text)
             savefile.WriteLine("[Port] = " & PortNum.Text)
             savefile.WriteLine("[Global] = " & GlobalDevice.Checked)

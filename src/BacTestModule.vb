@@ -490,10 +490,13 @@ Module BacTestModule
     End Sub
 
     ''' <summary>
-    ''' Turns BacTest's scan part (the Scan button and the object list) on or off.
+    ''' Turns BacTest's scan part (its frame, the Scan button, the object list and the Temp
+    ''' ReadPropMult request to the device) on or off.
     ''' </summary>
     Public Sub SetScanWindow(ByVal OnOff As Boolean)
         BacTest.ScanFrame.Enabled = OnOff
+        BacTest.ScanButton.Enabled = OnOff
+        BacTest.TempReadPropMultToolStripMenuItem.Enabled = OnOff
         BacTest.ListBox1.Enabled = OnOff
     End Sub
 #End Region

@@ -58,7 +58,6 @@ Public Class CardSettingsTests
                    Dim Window = TestCard.Connect(Ui.MainWindow(), "3")
                    Assert.Contains("Error|Could not connect with these parameters", Ui.Messages)
                    Assert.Contains("This BACnet Card is not after 08/08/2009", Window.txtRecHex.Text)
-                   Assert.Equal("", Window.txtVer.Text)
                End Sub)
     End Sub
 

@@ -154,9 +154,11 @@ Public Module TestCard
     End Function
 
     ''' <summary>
-    ''' Points the main window at the stand-in and connects, as a technician would.
+    ''' Points the main window at the stand-in and connects, as a technician would, with the
+    ''' Simple Test tab in front.
     ''' </summary>
     Public Function Connect(ByVal Window As BacnetConfigurator.frm_Config, Optional ByVal LastOctet As String = "2") As BacnetConfigurator.frm_Config
+        Window.tabNetwork.SelectedTab = Window.tabBACTest
         Window.txtIP_1.Text = "127"
         Window.txtIP_2.Text = "0"
         Window.txtIP_3.Text = "0"
