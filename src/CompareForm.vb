@@ -636,6 +636,7 @@ LoadNextObject:
                 cloneMsg.PBar.Visible = True
                 Dim Path As String = Application.StartupPath
                 Dim tw As System.IO.TextWriter = My.Computer.FileSystem.OpenTextFileWriter(Path + "\TempClone.cl1", False)
+                tw.NewLine = vbCrLf
                 frm_Config.WriteRowHeader(tw)
                 ' Rows are keyed by i.ToString, so leftovers from an earlier run would cause
                 ' duplicate-key errors.

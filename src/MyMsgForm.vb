@@ -3,8 +3,8 @@ Option Explicit On
 
 ''' <summary>
 ''' Reusable message dialog with one, two or three buttons. A click stores that button's return
-''' value in MsgResult and hides the form instead of closing it, so the same instance can be shown
-''' again.
+''' value in MsgResult and closes the form; shown without ShowDialog it is only hidden, so the same
+''' instance can be shown again.
 ''' </summary>
 Public Class MyMsgForm
 
@@ -29,12 +29,13 @@ Public Class MyMsgForm
     Dim LLMHStat As Boolean
 
     ''' <summary>
-    ''' Closing is always cancelled and the form is only hidden, so the instance and its settings
-    ''' survive for the next show.
+    ''' Shown without ShowDialog, closing is cancelled and the form is only hidden, so the instance
+    ''' and its settings survive for the next show. A dialog shown with ShowDialog closes for real,
+    ''' which gives back the windows it disabled; the instance survives that too.
     ''' </summary>
     Private Sub MyMsg_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         'prevent the user from closing this form manually
-        e.Cancel = True
+        e.Cancel = Not Modal
         ' Shown sets the result to -1, so closing from the title bar without pressing a button
         ' leaves 0. A button return value of 0 or less looks the same as that close.
         If Mres < 1 Then Mres = 0
@@ -227,25 +228,25 @@ Public Class MyMsgForm
     End Sub
 
     ''' <summary>
-    ''' Clearing LoopLock tells a caller polling LockIt that an answer is in. Hiding keeps the form
-    ''' for reuse.
+    ''' Clearing LoopLock tells a caller polling LockIt that an answer is in. Closing keeps the form
+    ''' for reuse (see MyMsg_FormClosing).
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Mres = Me.B1RV
         LoopLock = False
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Mres = Me.B2RV
         LoopLock = False
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Mres = Me.B3RV
         LoopLock = False
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub MyMsgForm_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus

@@ -96,6 +96,7 @@ Partial Public Class frm_Config
                                 ' Passing False overwrites any existing file of that name instead
                                 ' of appending.
                                 outFile = My.Computer.FileSystem.OpenTextFileWriter(MyString, False)
+                                outFile.NewLine = vbCrLf
                                 ' File layout: a tab-separated header of column names, one line
                                 ' per selected row, then bracketed sections with one value line
                                 ' each. [END CONFIG] closes the device part and the network part

@@ -86,6 +86,9 @@ Public Class Card
             Case "netnumber" : NetNumber = CInt(Value)
             Case "skip" : SkipFlag = CInt(Value)
             Case "vendor" : VendorID = CInt(Value)
+            Case "bus"
+                ' "bus=none": a card whose lighting bus does not answer.
+                If Value = "none" Then Bus.Clear()
             Case "object"
                 Dim Fields() As String = Value.Split(New Char() {","c}, 4)
                 Bus.Add(New BusObject With {.Raw = CInt(Fields(0)), .LCP = CInt(Fields(1)), .Absolute = CInt(Fields(2)), .Name = If(Fields.Length > 3, Fields(3), "")})
@@ -95,7 +98,10 @@ Public Class Card
     End Sub
 
     Public Sub Start()
-        If Online.Count = 0 Then Online = Bus.Select(AddressOf ToOnline).ToList()
+        ' A card that was set up before: its bus objects in RAM, in flash and online.
+        RebuildFromBus()
+        StoreBusInFlash()
+        OnlineFromFlash()
         Socket = New UdpClient()
         Socket.Client.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)
         Socket.Client.Bind(New IPEndPoint(IPAddress.Parse(Address), Port))
@@ -134,7 +140,11 @@ Public Class Card
         Dim Replies As New List(Of Byte())
         Dim Text As String = Latin1.GetString(Request)
         Dim Reply As String = Nothing
-        If Text.StartsWith("EDITLCD" & vbCr) Then Reply = AnswerConfiguration(Text.Substring(8))
+        If Text.StartsWith("EDITLCD" & vbCr & "D ") Then
+            Replies.AddRange(SystemObjects().Select(Function(Datagram) Latin1.GetBytes(Datagram)))
+        ElseIf Text.StartsWith("EDITLCD" & vbCr) Then
+            Reply = AnswerConfiguration(Text.Substring(8))
+        End If
         If Request.Length > 6 AndAlso Request(0) = &H81 Then
             Dim Frame() As Byte = AnswerBacnet(Request)
             If Frame IsNot Nothing Then Replies.Add(Frame)
@@ -174,12 +184,11 @@ Public Class Card
     Private Function AnswerConfiguration(ByVal Body As String) As String
         If Body = "" Then Return If(VersionNumber < 7.7, SettingsString(), Nothing)
         Dim Command As Char = Body(0)
-        If Body.Length > 2 AndAlso Body(1) = " "c Then
+        If Body.Length > 3 AndAlso Body.Substring(1, Body.Length - 2).Trim() = "" Then
             Select Case Command
                 Case "0"c : Return If(VersionNumber >= 7.7, SettingsString(), Nothing)
-                Case "3"c
-                    Resets += 1
-                    Return "OK"
+                Case "3"c : Return ResetCard()
+                Case "5"c : Return RebuildFromBus()
             End Select
             Return Nothing
         End If
@@ -232,7 +241,149 @@ Public Class Card
                 SkipFlag = Convert.ToInt32(Payload, 16)
                 Return "OK"
         End Select
-        Return Nothing
+        Return AnswerListCommand(Command, Payload)
+    End Function
+#End Region
+
+#Region "Object lists and flash"
+    ''' <summary>
+    ''' The flash: object records on page 0, the string index on page 8, strings from page 9 on.
+    ''' </summary>
+    Public ReadOnly Flash As New Dictionary(Of Integer, Byte())
+    Public FlashCount As Integer
+    Public FlashBits As Integer
+    ''' <summary>
+    ''' The list in RAM as last built: raw number, LCP, absolute number; the device last as FFFF.
+    ''' </summary>
+    Public RamList As New List(Of BusObject)
+    Public Scanning As Boolean = True
+
+    Private Function FlashPage(ByVal Page As Integer) As Byte()
+        If Not Flash.ContainsKey(Page) Then Flash(Page) = New Byte(65535) {}
+        Return Flash(Page)
+    End Function
+
+    ''' <summary>
+    ''' Whether the suppress flags leave out a bus point: bits 0 and 1 the dimmer objects, 2 the
+    ''' photocells, 3 the switches, 4 the groups, 5 the relays.
+    ''' </summary>
+    Private Function Suppressed(ByVal Raw As Integer) As Boolean
+        If Raw < 1017 Then Return (SetupFlag And 32) <> 0
+        If Raw < 2033 Then Return (SetupFlag And 3) <> 0
+        If Raw < 2541 Then Return (SetupFlag And 4) <> 0
+        If Raw < 4319 Then Return (SetupFlag And 8) <> 0
+        Return (SetupFlag And 16) <> 0
+    End Function
+
+    ''' <summary>
+    ''' "5": the RAM list and the online table anew from the bus; BAD COMM without a bus.
+    ''' </summary>
+    Private Function RebuildFromBus() As String
+        If Bus.Count = 0 Then Return "BAD COMM"
+        RamList = Bus.Where(Function(b) Not Suppressed(b.Raw)).ToList()
+        Online = RamList.Select(AddressOf ToOnline).ToList()
+        RamList.Add(New BusObject With {.Raw = &HFFFF})
+        Return "OK"
+    End Function
+
+    ''' <summary>
+    ''' Stores the bus in flash, as an upload of every bus object with its name does.
+    ''' </summary>
+    Private Sub StoreBusInFlash()
+        Dim Address As Integer = 0
+        FlashCount = Bus.Count
+        For n = 0 To Bus.Count - 1
+            Dim Name() As Byte = Latin1.GetBytes(Bus(n).Name)
+            Array.Copy(New Byte() {CByte(Bus(n).Raw >> 8), CByte(Bus(n).Raw And 255), CByte(Bus(n).LCP), CByte(Bus(n).Absolute)}, 0, FlashPage(0), n * 4, 4)
+            Array.Copy(New Byte() {CByte(Address >> 8), CByte(Address And 255), 9, CByte(Name.Length)}, 0, FlashPage(8), n * 4, 4)
+            Array.Copy(Name, 0, FlashPage(9), Address, Name.Length)
+            Address += Name.Length
+        Next
+        FlashBits = 3
+    End Sub
+
+    ''' <summary>
+    ''' The flash records as a list, with their uploaded descriptions as names.
+    ''' </summary>
+    Private Function FlashList() As List(Of BusObject)
+        Dim List As New List(Of BusObject)
+        For n = 0 To FlashCount - 1
+            Dim Record = FlashPage(0).Skip(n * 4).Take(4).ToArray()
+            Dim Index = FlashPage(8).Skip(n * 4).Take(4).ToArray()
+            Dim Name As String = ""
+            If (FlashBits And 2) <> 0 Then Name = Latin1.GetString(FlashPage(Index(2)), Index(0) * 256 + Index(1), Index(3))
+            List.Add(New BusObject With {.Raw = Record(0) * 256 + Record(1), .LCP = Record(2), .Absolute = Record(3), .Name = Name})
+        Next
+        Return List
+    End Function
+
+    ''' <summary>
+    ''' "7": the online table from the flash records and strings.
+    ''' </summary>
+    Private Function OnlineFromFlash() As String
+        Online = FlashList().Select(AddressOf ToOnline).ToList()
+        Return "OK"
+    End Function
+
+    ''' <summary>
+    ''' "3": the online table from flash when the object list is there, else from the bus.
+    ''' </summary>
+    Private Function ResetCard() As String
+        Resets += 1
+        If (FlashBits And 1) <> 0 Then Return OnlineFromFlash()
+        RebuildFromBus()
+        Return "OK"
+    End Function
+
+    ''' <summary>
+    ''' "6": one entry of the list in RAM (0) or in flash (1), numbered from 1.
+    ''' </summary>
+    Private Function RawEntry(ByVal Payload As String) As String
+        Dim List = If(AscW(Payload(0)) = 0, RamList, FlashList())
+        Dim Number As Integer = AscW(Payload(1)) * 256 + AscW(Payload(2))
+        If Number < 1 OrElse Number > List.Count Then Return "NO ENTRY"
+        Dim Entry = List(Number - 1)
+        Return "OK" & Entry.Raw.ToString("X4") & Entry.LCP.ToString("X2") & Entry.Absolute.ToString("X2")
+    End Function
+
+    ''' <summary>
+    ''' "D": one datagram a bus object (raw number, board, zero-based point, CR LF), then OK.
+    ''' </summary>
+    Private Function SystemObjects() As List(Of String)
+        Dim Stream = Bus.Select(Function(b) b.Raw.ToString("X4") & b.LCP.ToString("X2") & (b.Absolute - 1).ToString("X4") & vbCrLf).ToList()
+        Stream.Add("OK")
+        Return Stream
+    End Function
+
+    ''' <summary>
+    ''' The flash and object-list commands among the short ones; Nothing for any other.
+    ''' </summary>
+    Private Function AnswerListCommand(ByVal Command As Char, ByVal Payload As String) As String
+        Dim Bytes() As Byte = Latin1.GetBytes(Payload)
+        Select Case Command
+            Case "A"c : Scanning = Bytes(0) <> 0
+            Case "9"c
+                If (Bytes(0) And 128) <> 0 Then
+                    FlashBits = FlashBits Or (Bytes(0) And 127)
+                Else
+                    FlashBits = FlashBits And Not Bytes(0)
+                End If
+            Case "B"c
+                If Bytes(0) = 0 Then
+                    Flash.Remove(0)
+                Else
+                    For Each Page In Flash.Keys.Where(Function(k) k >= 8).ToList()
+                        Flash.Remove(Page)
+                    Next
+                End If
+            Case "@"c
+                Array.Copy(Bytes, 4, FlashPage(Bytes(2)), Bytes(0) * 256 + Bytes(1), Bytes(3))
+            Case "8"c : FlashCount = Bytes(0) * 256 + Bytes(1)
+            Case "7"c : Return OnlineFromFlash()
+            Case "6"c : Return RawEntry(Payload)
+            Case Else : Return Nothing
+        End Select
+        Return "OK"
     End Function
 #End Region
 

@@ -12,7 +12,7 @@ Public Class BacTestWindowTests
     ''' </summary>
     Private Shared Function OpenTestWindow() As BacTest
         Dim Window = TestCard.Connect(Ui.MainWindow())
-        Window.tabNetwork.SelectedTab = Window.tabSetting
+        Ui.ShowTab(Window, Window.tabSetting)
         Window.txtTechPWD.Text = Window.txtMachine.Text.ToLower()
         Window.btnBACnetTest.PerformClick()
         Dim Test = BacnetConfigurator.My.MyProject.Forms.BacTest
@@ -47,7 +47,7 @@ Public Class BacTestWindowTests
                    Dim Window = Ui.MainWindow()
                    Dim Test = BacnetConfigurator.My.MyProject.Forms.BacTest
                    Test.Hide()
-                   Window.tabNetwork.SelectedTab = Window.tabSetting
+                   Ui.ShowTab(Window, Window.tabSetting)
                    Window.txtTechPWD.Text = "not-" & Window.txtMachine.Text
                    Window.btnBACnetTest.PerformClick()
                    Assert.False(Test.Visible)

@@ -71,7 +71,7 @@ Public Class MainWindowTests
     Public Sub SettingTabShowsAboutAndReadMeTexts()
         Ui.Run(Sub()
                    Dim Window = Ui.MainWindow()
-                   Window.tabNetwork.SelectedTab = Window.tabSetting
+                   Ui.ShowTab(Window, Window.tabSetting)
                    Window.btnAbout.PerformClick()
                    Assert.Contains("BACnet Configurator -- Version 1.0", Window.rtbText.Text)
                    Assert.Contains("BACnet Vendor IDs.htm", Window.rtbText.Text)

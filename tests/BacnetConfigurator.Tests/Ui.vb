@@ -20,12 +20,25 @@ Public Module Ui
     ''' </summary>
     Public ReadOnly MyMsgAnswers As New Queue(Of Integer)
     ''' <summary>
+    ''' Paths to give the next file dialogs, in order; Nothing cancels one.
+    ''' </summary>
+    Public ReadOnly FileAnswers As New Queue(Of String)
+    ''' <summary>
     ''' Every message box's caption and text as "caption|text", and every MyMsgForm's text.
     ''' </summary>
     Public ReadOnly Messages As New List(Of String)
 
     Private Sub Start()
         If UiThread IsNot Nothing Then Exit Sub
+        ' Connect saves the address it used in the data folder's settings file: put the file back as
+        ' the tests found it when they end.
+        Dim SettingsFile = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\BacnetTest\LCD_Bacnet.xml"
+        Dim Found As String = If(IO.File.Exists(SettingsFile), IO.File.ReadAllText(SettingsFile), Nothing)
+        Dim PutBack As EventHandler = Sub()
+                                          If Found Is Nothing Then IO.File.Delete(SettingsFile) Else IO.File.WriteAllText(SettingsFile, Found)
+                                      End Sub
+        AddHandler AppDomain.CurrentDomain.DomainUnload, PutBack
+        AddHandler AppDomain.CurrentDomain.ProcessExit, PutBack
         Dim Ready As New ManualResetEvent(False)
         UiThread = New Thread(Sub()
                                   Marshal = New Control()
@@ -69,6 +82,16 @@ Public Module Ui
                 Dim Text = CStr(OpenForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(OpenForm))
                 Messages.Add(OpenForm.Text & "|" & Text)
                 OpenForm.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
+            ElseIf OpenForm.GetType().Name = "DialogForm" AndAlso OpenForm.Visible Then
+                Dim Owner = FieldOf(OpenForm, "owner")
+                Dim Field = Function(Name As String) FieldOf(Owner, Name)
+                Dim Path = If(FileAnswers.Count > 0, FileAnswers.Dequeue(), Nothing)
+                If Path Is Nothing Then
+                    DirectCast(Field("cancelButton"), Button).PerformClick()
+                Else
+                    DirectCast(Field("fileNameComboBox"), ComboBox).Text = Path
+                    DirectCast(Field("openSaveButton"), Button).PerformClick()
+                End If
             ElseIf TypeOf OpenForm Is BacnetConfigurator.MyMsgForm AndAlso OpenForm.Modal AndAlso OpenForm.Visible Then
                 Dim Dialog = DirectCast(OpenForm, BacnetConfigurator.MyMsgForm)
                 Messages.Add(Dialog.Text & "|" & Dialog.MsgText)
@@ -80,6 +103,17 @@ Public Module Ui
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' A private field of Target, declared on its type or one it inherits.
+    ''' </summary>
+    Private Function FieldOf(ByVal Target As Object, ByVal Name As String) As Object
+        Dim Type = Target.GetType()
+        Do While Type.GetField(Name, BindingFlags.NonPublic Or BindingFlags.Instance) Is Nothing
+            Type = Type.BaseType
+        Loop
+        Return Type.GetField(Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Target)
+    End Function
 
     ''' <summary>
     ''' The program's main window, its default instance on the UI thread, shown once.
@@ -122,6 +156,14 @@ Public Module Ui
     End Sub
 
     ''' <summary>
+    ''' Brings a tab of the main window to the front, as a click on it would.
+    ''' </summary>
+    Public Sub ShowTab(ByVal Window As BacnetConfigurator.frm_Config, ByVal Page As TabPage)
+        Window.tabNetwork.SelectedTab = Page
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
     ''' Pumps the UI thread's messages for the given time.
     ''' </summary>
     Public Sub Pump(ByVal Milliseconds As Integer)
@@ -158,7 +200,7 @@ Public Module TestCard
     ''' Simple Test tab in front.
     ''' </summary>
     Public Function Connect(ByVal Window As BacnetConfigurator.frm_Config, Optional ByVal LastOctet As String = "2") As BacnetConfigurator.frm_Config
-        Window.tabNetwork.SelectedTab = Window.tabBACTest
+        Ui.ShowTab(Window, Window.tabBACTest)
         Window.txtIP_1.Text = "127"
         Window.txtIP_2.Text = "0"
         Window.txtIP_3.Text = "0"
