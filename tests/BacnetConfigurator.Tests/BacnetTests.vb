@@ -5,10 +5,6 @@ Imports BacnetConfigurator
 ''' </summary>
 Public Class BacnetTests
 
-    Private Shared Sub Use(ByVal Box As CheckBox, ByVal Checked As Boolean)
-        Box.Checked = Checked
-    End Sub
-
     <Fact>
     Public Sub WhoIsShowsTheDeviceAndLooksUpTheVendorName()
         Dim Card = TestCard.Start("vendor=7")
@@ -36,9 +32,9 @@ Public Class BacnetTests
         Ui.Messages.Clear()
         Ui.Run(Sub()
                    Dim Window = TestCard.Connect(Ui.MainWindow())
-                   Use(Window.cbxWhoGlobal, False)
-                   Use(Window.USEDADR, True)
-                   Use(Window.UseSADR, True)
+                   Window.cbxWhoGlobal.Checked = False
+                   Window.USEDADR.Checked = True
+                   Window.UseSADR.Checked = True
                    Window.SADRNetNum.Text = "5"
                    Window.SADRValue.Text = "192:168"
                    Try
@@ -51,9 +47,9 @@ Public Class BacnetTests
                        Window.btnWhoIs.PerformClick()
                        Assert.Equal("", Window.lblMaxAPDU.Text)
                    Finally
-                       Use(Window.cbxWhoGlobal, True)
-                       Use(Window.USEDADR, False)
-                       Use(Window.UseSADR, False)
+                       Window.cbxWhoGlobal.Checked = True
+                       Window.USEDADR.Checked = False
+                       Window.UseSADR.Checked = False
                    End Try
                End Sub)
         ' Control 28: DNET and SNET; net 5, two address bytes C0 A8; the range 1000 to 1000.

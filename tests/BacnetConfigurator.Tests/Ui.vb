@@ -162,17 +162,6 @@ Public Module Ui
         Window.tabNetwork.SelectedTab = Page
         Application.DoEvents()
     End Sub
-
-    ''' <summary>
-    ''' Pumps the UI thread's messages for the given time.
-    ''' </summary>
-    Public Sub Pump(ByVal Milliseconds As Integer)
-        Dim Until = DateTime.Now.AddMilliseconds(Milliseconds)
-        Do While DateTime.Now < Until
-            Application.DoEvents()
-            Thread.Sleep(5)
-        Loop
-    End Sub
 End Module
 
 ''' <summary>
