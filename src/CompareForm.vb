@@ -718,7 +718,6 @@ LoadNextObject:
         ' when more than one object was found.
         If NumberOfObjectsFound > 1 Then
             Dim tstr As String = SaveClone.FileName
-            tstr = IO.Path.GetFileName(tstr)
             Dim Tstr1 As String = Application.StartupPath
             My.Computer.FileSystem.CopyFile(Tstr1 + "\TempClone.cl1", tstr, True)
             My.Computer.FileSystem.DeleteFile(Tstr1 + "\TempClone.cl1")

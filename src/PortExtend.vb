@@ -46,7 +46,11 @@ Public Class PortExtend
             For Each Process1 In AllProcesses
                 ' InStr gives the match position, so any nonzero result counts. Any process whose
                 ' name contains the check text is taken as the program.
-                If InStr(Process1.ProcessName, PortExtenderCheckName) Then app_Running = True
+                Try
+                    If InStr(Process1.ProcessName, PortExtenderCheckName) Then app_Running = True
+                Catch ex As InvalidOperationException
+                    ' The process ended after GetProcesses listed it, so it has no name to check.
+                End Try
             Next Process1
             Process1 = Nothing
             AllProcesses = Nothing

@@ -53,6 +53,9 @@ Partial Public Class frm_Config
         Me.MinimumSize = Size
         Me.MaximumSize = Size
         SetTabColor(False)
+        ' SelectionColor makes the capture boxes' handles on Windows, not under Mono, where a box
+        ' made later, when Data Capture is first shown, loses its colours: make them here.
+        Dim CaptureHandles() As IntPtr = {txtRecHex.Handle, txtRecDec.Handle}
         lblSoftwareVersion.Text = "Software Version " & My.Application.Info.Version.ToString
 
     End Sub
@@ -269,7 +272,8 @@ Partial Public Class frm_Config
         Return ReturnTmp
     End Function
     ''' <summary>
-    ''' Sets Enabled and ForeColor on every control inside every tab page. tabNetwork is enabled for
+    ''' Sets Enabled on every control inside every tab page, and ForeColor on all but the two capture
+    ''' boxes, whose text keeps its sent and received colours. tabNetwork is enabled for
     ''' the work, and its previous Enabled state is restored at the end.
     ''' </summary>
     Private Sub SetTabColor(ByVal ItsEnabled As Boolean)
@@ -295,7 +299,7 @@ Partial Public Class frm_Config
             For Each tb As TabPage In tabNetwork.TabPages
                 For Each ct As Control In tb.Controls
                     ct.Enabled = ItsEnabled
-                    ct.ForeColor = NewTabCol
+                    If ct IsNot txtRecHex And ct IsNot txtRecDec Then ct.ForeColor = NewTabCol
                 Next
                 TabText = tb.Text
                 tb.Text = TabText

@@ -201,7 +201,6 @@ Partial Public Class frm_Config
             Dim w1 As New WaitClass 'assign wait object and parameters
             If MyVerNumber > 114 Then
                 Call GetSubNetString()
-                LastSubnetMask.Text = CheckSubNetMask
                 With w1
                     .TimerInterval = 100
                     .TimerModal = True
@@ -219,7 +218,6 @@ Partial Public Class frm_Config
                     Panel5.Visible = False
                 End If
                 Call GetMyIPString()
-                LastIPMask.Text = CheckIPMask
                 With w1
                     .TimerInterval = 100
                     .TimerModal = True
@@ -258,6 +256,8 @@ Partial Public Class frm_Config
                 End With
                 w1.WaitForIt()
             End If
+            LastSubnetMask.Text = CheckSubNetMask
+            LastIPMask.Text = CheckIPMask
 
             Call Check_Write_Button()
 

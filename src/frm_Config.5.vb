@@ -203,7 +203,7 @@ Partial Public Class frm_Config
             Dim i As Integer = 0
             Dim endi As Integer = 0
             endi = strRtrn.Length - 5
-            Do
+            Do While i <= endi
                 Select Case strRtrn.Substring(i, 5)
                     Case "&amp;" ' & sign
                         ' This keeps the "&" and drops the four characters after it. Example:
@@ -214,7 +214,7 @@ Partial Public Class frm_Config
                         endi = strRtrn.Length - 5
                 End Select
                 i = i + 1
-            Loop While i < endi
+            Loop
 
             Return strRtrn
 

@@ -15,6 +15,9 @@ Public Class BacnetTests
                    Card.VendorID = 999
                    Window.btnWhoIs.PerformClick()
                    Assert.Equal("Not Match", Window.lblVendorName.Text)
+                   Card.VendorID = 1
+                   Window.btnWhoIs.PerformClick()
+                   Assert.Equal("NIST", Window.lblVendorName.Text)
                    Dim VendorFile = IO.Path.Combine(Environment.CurrentDirectory, "BACnet Vendor IDs.htm")
                    IO.File.Move(VendorFile, VendorFile & ".away")
                    Try

@@ -10,6 +10,8 @@ Public Class CardSettingsTests
     Public Sub ConnectReadsAnOldCardWithItsSuppressList()
         TestCard.Start("version=9.3", "setup=5", "device=4321", "base=100", "name=Plant Room East", "returnip=10.1.2.3")
         Ui.Run(Sub()
+                   ' The hidden subnet boxes hold a mask that no card has read.
+                   Ui.MainWindow().SubNet3.Text = "254"
                    Dim Window = TestCard.Connect(Ui.MainWindow())
                    Assert.Equal({"4321", "100", "Plant Room East", "9.3"}, {Window.txtDevNo.Text, Window.txtBOP.Text, Window.txtDevName.Text, Window.txtVer.Text})
                    Assert.Equal({"10", "1", "2", "3"}, {Window.txtRetIP_1.Text, Window.txtRetIP_2.Text, Window.txtRetIP_3.Text, Window.txtRetIP_4.Text})
@@ -17,7 +19,11 @@ Public Class CardSettingsTests
                    Assert.Equal({0, 2}, Window.clbSetupFlag.CheckedIndices.Cast(Of Integer)().ToArray())
                    Assert.Equal("Write 9.3 +", Window.btnWrite.Text)
                    Assert.False(Window.Panel4.Visible)
+                   ' Unedited, the card leaves nothing to write.
+                   Ui.CallPrivate(Window, "Check_Write_Button")
+                   Assert.False(Window.btnWrite.Enabled)
                    ' Data Capture: the request in red, the reply in green, as hex and as text.
+                   Ui.ShowTab(Window, Window.tabDataFlow)
                    Assert.Contains("45 44 49 54 4C 43 44 0D     30 20", Window.txtRecHex.Text)
                    Assert.Contains("EDITLCD#    0", Window.txtRecDec.Text)
                    Assert.Contains("Plant Ro", Window.txtRecDec.Text)

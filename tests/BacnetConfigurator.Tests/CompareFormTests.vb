@@ -66,7 +66,7 @@ Public Class CompareFormTests
     <Fact>
     Public Sub CreateCloneFileSavesTheFlashListWithNamesWhereTheUserChooses()
         Dim Card = TestCard.Start("version=123", "device=1234", "name=Clone Source")
-        Dim Chosen = IO.Path.Combine(Environment.CurrentDirectory, "made.cln")
+        Dim Chosen = IO.Path.Combine(IO.Path.GetTempPath(), "made.cln")
         Ui.Run(Sub()
                    Dim Compare = OpenCompareForm()
                    Ui.FileAnswers.Enqueue(Chosen)
