@@ -70,12 +70,6 @@ Public Module Ui
         If Failure IsNot Nothing Then Throw New Exception("On the UI thread: " & Failure.Message, Failure)
     End Sub
 
-    Public Function Run(Of T)(ByVal Func As Func(Of T)) As T
-        Dim Result As T
-        Run(Sub() Result = Func())
-        Return Result
-    End Function
-
     Private Sub AnswerTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles AnswerTimer.Tick
         For Each OpenForm As Form In Application.OpenForms.Cast(Of Form)().ToArray()
             If OpenForm.GetType().Name = "MessageBoxForm" AndAlso OpenForm.Visible Then
