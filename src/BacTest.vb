@@ -70,7 +70,8 @@ Public Class BacTest
             PlaceIntoBuffer(0, Get2DigitHex(GetTransID()))
             PlaceIntoBuffer(0, "0c0c", 0, 0)
             PlaceIntoBuffer(1, "", IntegratedObject, 4)
-            PlaceIntoBuffer("1955", "", 0, 0)
+            PlaceIntoBuffer(0, "1955", 0, 0)
+            FinishRequest(LPtr)
 
         Catch ex As Exception
             MsgBox(ex.ToString)
@@ -344,7 +345,8 @@ Public Class BacTest
                 '1st will try the Device ref.
                 If Not DontUseBacnetObjects Then
                     ' Property 77 is Object_Name. The device name is read with up to three tries;
-                    ' on success the device becomes slot 1, keyed by its identifier string.
+                    ' the device becomes slot 1, keyed by its identifier string, with no name when
+                    ' all three fail.
                     SendString = AssembleThisRequest(77, DeviceIdentifierString, 0)
                     frm_Config.displaySend(OutBufString)
 
@@ -356,11 +358,11 @@ Public Class BacTest
                             y = GetBacnetString(ProxyApplicationString)
                             Label14.Text = PropertyValue
                             BNObj.BNObject.ObjectName = Label14.Text
-                            BNObj.BNObject.ReadableObjectType = DeviceIdentifierString
-                            BacnetObjectList.Add(BNObj, DeviceIdentifierString)
                             Exit For
                         End If
                     Next
+                    BNObj.BNObject.ReadableObjectType = DeviceIdentifierString
+                    BacnetObjectList.Add(BNObj, DeviceIdentifierString)
                 End If
 
 
@@ -470,12 +472,13 @@ Public Class BacTest
             End If
 
 
-            ScanButton.Enabled = True
-            XmitLabel.Image = ImageList1.Images(3)
         Catch ex As Exception
 
             t = MsgBox(ex.ToString)
 
+        Finally
+            ScanButton.Enabled = True
+            XmitLabel.Image = ImageList1.Images(3)
         End Try
     End Sub
 
@@ -1058,7 +1061,9 @@ Public Class BacTest
                         Do While WaitTimerFlag
                             System.Windows.Forms.Application.DoEvents()
                         Loop
-                        Waitinterval = 0
+                        ' The last wait covers only the sends after this pause; with none after
+                        ' it, it covers the whole batch, as an interval of 0 would raise.
+                        If LGobJ < SelectedOperatingList.Count Then Waitinterval = 0
                         WaitTimer.Enabled = False
                     End If
                     Application.DoEvents()  'Bag fix 1/8/09  to ensure invokeIDArray is being populated.
@@ -1396,6 +1401,8 @@ Public Class BacTest
             For LGobJ = 1 To SelectedOperatingList.Count
                 ElCount = ElCount + 1
                 ObjT = SelectedOperatingList(ElCount)
+                ' An object that is not written sends nothing, not the last object's command.
+                Cmd = ""
                 'only analog outputs and binary outputs are written
                 Select Case ObjT.BNObject.ObjectType
                     Case 1, 4
@@ -1452,7 +1459,8 @@ Public Class BacTest
                 llmConnection.SendApplicationSocket(Cmd)
                 If ElCount = MaxRead Then
                     'fix for when do panels that are already on
-                    WaitTimer.Interval = Waitinterval * 2
+                    ' Twice the wait budget of the writes so far.
+                    WaitTimer.Interval = Toolow * 2
                     WaitTimerFlag = True
                     WaitTimer.Enabled = True
 
@@ -1654,6 +1662,7 @@ Public Class BacTest
 
             XmitLabel.Image = ImageList1.Images(3)
         Catch ex As Exception
+            MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "Error")
         Finally
         End Try
 

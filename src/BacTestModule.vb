@@ -223,7 +223,7 @@ Module BacTestModule
     ''' <summary>
     ''' Writes the frame's whole length into its BVLC header and returns the frame as characters.
     ''' </summary>
-    Private Function FinishRequest(ByVal LPtr As Integer) As String
+    Public Function FinishRequest(ByVal LPtr As Integer) As String
         Dim FrameLength As Integer = OutBufPtr
         OutBufPtr = LPtr
         PlaceIntoBuffer(1, "", FrameLength, 2)

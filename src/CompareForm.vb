@@ -390,7 +390,8 @@ LoadNextObject:
             ' 32 groups take 4320 to 4351 above CardOffset.
             mnewobj.BNObject.ObjectNumber = basev + (i) + CardOffset
 
-            mnewobj.BNObject.ReadableObjectType = frm_Config.GetXDigitHex(devoffset + CDbl(mnewobj.BNObject.ReadableObjectType) + CardOffset, 8)
+            ' ObjectNumber already holds CardOffset, so only the type offset is added.
+            mnewobj.BNObject.ReadableObjectType = frm_Config.GetXDigitHex(devoffset + mnewobj.BNObject.ObjectNumber, 8)
             mnewobj.BNObject.ObjectType = &H0
         End If
     End Sub
@@ -561,7 +562,8 @@ LoadNextObject:
     Public Sub AddRowsIfNecessary(ByRef InColl As Collection)
         Dim s1 As Integer = InColl.Count
         Dim s2 = dgvComparison.Rows.Count
-        ' Rows are only ever added, so rows left from a longer earlier list stay in the grid.
+        ' Rows are only ever added, so rows left from a longer earlier list stay in the grid,
+        ' emptied by DisplayObjects.
         If s1 > s2 Then
             dgvComparison.Rows.Add(s1 - s2)
         End If
@@ -884,7 +886,7 @@ LoadNextObject:
 
     Public Sub CreateAndSort(ByRef IColl As Collection)
         AuxiliaryDataGrid.Rows.Clear()
-        AuxiliaryDataGrid.Rows.Add(IColl.Count)
+        If IColl.Count > 0 Then AuxiliaryDataGrid.Rows.Add(IColl.Count)
 
 
         For i = 1 To IColl.Count
@@ -963,6 +965,11 @@ LoadNextObject:
 
         CreateAndSort(InColl)
         AddRowsIfNecessary(InColl)
+        ' The column pair is emptied first, so rows left from a longer earlier list hold no entries.
+        For Each Row As DataGridViewRow In dgvComparison.Rows
+            Row.Cells(WhichColumn * 2 - 2).Value = Nothing
+            Row.Cells(WhichColumn * 2 - 1).Value = Nothing
+        Next
         AddColumnData(InColl, WhichColumn)
     End Sub
 

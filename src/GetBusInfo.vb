@@ -287,7 +287,9 @@ Public Class GetBusInfo
                                         DArray(Counter) = 1
                                     End If
                                 End If
-                                EqualsPtr = CommaPtr
+                                ' Past the closing bracket the pointer stays put, so the entries left
+                                ' keep the default 1.
+                                If CommaPtr <> 0 Then EqualsPtr = CommaPtr
                             Next
                             Exit Select
                         End If

@@ -75,12 +75,13 @@ away:
             Startpos = InStr(tempstr, Chr(13))
             receivebuff = Nothing
             If Startpos <> 0 Then 'if we have got a EOL then cut, save, post...
-                ReceiveInstructionQueue(ReceiveInstructionQueuePointer) = ReceiveInstructionQueue(ReceiveInstructionQueuePointer) & tempstr
+                ReceiveInstructionQueue(ReceiveInstructionQueuePointer) = ReceiveInstructionQueue(ReceiveInstructionQueuePointer) & Left(tempstr, Startpos)
                 RaiseEvent GotInstructionString(ReceiveInstructionQueue(ReceiveInstructionQueuePointer))
                 ReceiveInstructionQueuePointer = (ReceiveInstructionQueuePointer + 1) Mod 10
-                ' Keeps the text after the carriage return for the next slot. For example,
-                ' "OK" & Chr(13) & "X" gives Startpos 3 and Len 4, so "X" is carried over.
-                ReceiveInstructionQueue(ReceiveInstructionQueuePointer) = ReceiveInstructionQueue(ReceiveInstructionQueuePointer) & Right(tempstr, Len(tempstr) - Startpos)
+                ' The next slot starts with the text after the carriage return, replacing what it
+                ' held ten messages ago. For example, "OK" & Chr(13) & "X" gives Startpos 3 and
+                ' Len 4, so "X" is carried over.
+                ReceiveInstructionQueue(ReceiveInstructionQueuePointer) = Right(tempstr, Len(tempstr) - Startpos)
             Else
                 ' Without a carriage return the fragment stays in the current slot until a
                 ' later datagram brings one.
@@ -174,10 +175,10 @@ away:
                 ' from here.
                 RaiseEvent GotApplicationString(ReceiveApplicationQueue(ReceiveApplicationQueuePointer))
 
-                ' Clearing the slot before advancing means it starts empty when the pointer
-                ' wraps back to it after 1000 datagrams.
-                ReceiveApplicationQueue(ReceiveApplicationQueuePointer) = ""
+                ' The slot keeps its datagram for the processing loop; the next slot is cleared
+                ' after advancing, so it starts empty when the pointer wraps back to it.
                 ReceiveApplicationQueuePointer = (ReceiveApplicationQueuePointer + 1) Mod 1000
+                ReceiveApplicationQueue(ReceiveApplicationQueuePointer) = ""
                 If ThreadAbortFlag = True Then Exit Do
             Catch ex As Exception
 
@@ -203,8 +204,8 @@ away:
                         If Len(ReceiveApplicationQueue(ProcessApplicationQueuePointer)) <> 0 Then
                             k = CInt(BacTest.GetBacnetString(ReceiveApplicationQueue(ProcessApplicationQueuePointer), True))  'get the invoke ID
 
-                            ' With an invoke ID of 0 the pointer is not advanced, so the same
-                            ' slot is read again on the next pass.
+                            ' A slot whose invoke ID is 0 matches nothing, and the pointer moves
+                            ' past it all the same.
                             If k <> 0 Then
                                 'given an invokeID we now need to steer this to the string with the same ID
                                 ' so we loop through the outstanding invoke ID's and check each against the invokeIDarray,
@@ -222,9 +223,9 @@ away:
                                         Exit For
                                     End If
                                 Next j
-                                ReceiveApplicationQueue(ProcessApplicationQueuePointer) = ""
-                                ProcessApplicationQueuePointer = (ProcessApplicationQueuePointer + 1) Mod 1000
                             End If
+                            ReceiveApplicationQueue(ProcessApplicationQueuePointer) = ""
+                            ProcessApplicationQueuePointer = (ProcessApplicationQueuePointer + 1) Mod 1000
                         Else
                             ProcessApplicationQueuePointer = (ProcessApplicationQueuePointer + 1) Mod 1000
                         End If
@@ -244,9 +245,10 @@ away:
             ' If socket creation or Connect throws, the empty Catch drops the error and
             ' IsConnectedNow stays False.
             IsConnectedNow = False
-            ' Aborts all five threads, not only the application pair. An aborted Thread object
-            ' cannot be started again, which is why new ones are created below.
-            CloseThreads()
+            ' Aborts the application pair only, so a running instruction link stays up. An aborted
+            ' Thread object cannot be started again, which is why new ones are created below.
+            If Not (SendApplicationThread Is Nothing) Then SendApplicationThread.Abort()
+            If Not (ReceiveApplicationThread Is Nothing) Then ReceiveApplicationThread.Abort()
             SendApplicationThread = New System.Threading.Thread(AddressOf SendApplicationThreadLoop)
             ReceiveApplicationThread = New System.Threading.Thread(AddressOf ReceiveApplicationThreadLoop)
             If Not (ApplicationSocket Is Nothing) Then
@@ -290,9 +292,9 @@ away:
         Dim ipHe As IPHostEntry, x As String, IPk As IPAddress
         Dim ipa As IPAddress = Nothing
         Try
-            ' Looks up the USERDOMAIN value in DNS and takes the first address, which can be
-            ' IPv6 or any adapter. On failure Nothing is returned after the message box.
-            x = Environ("USERDOMAIN")  'get a string of this machines domain name
+            ' Looks up this host's name in DNS and takes the first address, which can be IPv6 or
+            ' any adapter. On failure Nothing is returned after the message box.
+            x = Dns.GetHostName()  'get a string of this machine's name
             ipHe = Dns.GetHostEntry(x)
 
             IPk = ipHe.AddressList(0)

@@ -39,6 +39,8 @@ Public Class MyMsgForm
         ' Shown sets the result to -1, so closing from the title bar without pressing a button
         ' leaves 0. A button return value of 0 or less looks the same as that close.
         If Mres < 1 Then Mres = 0
+        ' A close without a button is an answer too, for a caller polling LockIt.
+        LoopLock = False
         Hide()
     End Sub
 

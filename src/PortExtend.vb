@@ -75,6 +75,8 @@ Public Class PortExtend
 
         GetProxyPort = False
         Try
+            ' Removed first, so repeated calls leave one handler attached.
+            RemoveHandler ProxyTimer.Tick, AddressOf ProxyTimerTimeout
             AddHandler ProxyTimer.Tick, AddressOf ProxyTimerTimeout
             ProxyPresentFlag = False
             GetProxyPort = False
@@ -115,6 +117,7 @@ Public Class PortExtend
 
                     llmConnection.ConnectApplicationSocket(TCPIPSendPoint)
                     SavedLocalPort = RemotePort
+                    GetProxyPort = llmConnection.Isconnected
                     Exit Function
                 End If
             Else
@@ -169,6 +172,7 @@ Public Class PortExtend
                         llmConnection.ConnectApplicationSocket(TCPIPSendPoint)
                         'save it in case we aren't running through the proxy
                         SavedLocalPort = RemotePort + 1
+                        GetProxyPort = llmConnection.Isconnected
                     End If
                 End If
             End If

@@ -136,7 +136,7 @@ Public Class Card
     ''' <summary>
     ''' The datagrams the card sends back for one request.
     ''' </summary>
-    Public Function Answer(ByVal Request() As Byte) As List(Of Byte())
+    Public Overridable Function Answer(ByVal Request() As Byte) As List(Of Byte())
         Dim Replies As New List(Of Byte())
         Dim Text As String = Latin1.GetString(Request)
         Dim Reply As String = Nothing

@@ -90,6 +90,27 @@ Public Class BacTestWindowTests
     End Sub
 
     <Fact>
+    Public Sub ScanListsTheObjectsWhenTheDeviceNameIsLostAndGivesScanBackAfterAFault()
+        ' The card never answers the read of its own Object_Name (device 1000, property 77).
+        Dim Card As New CardThatFails With {.Matching = Function(Request) Request.Contains(CardStandIn.Card.Latin1.GetString({&HC, 2, 0, 3, &HE8, &H19, &H4D}))}
+        TestCard.Start(Card, "version=123")
+        Ui.Messages.Clear()
+        Ui.Run(Sub()
+                   Dim Test = OpenTestWindow()
+                   Test.Button1.PerformClick()
+                   Test.ScanButton.PerformClick()
+                   Assert.Equal(7, Test.ListBox1.Items.Count)
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("Exception"))
+                   ' A card that lists an object twice ends the scan in an error; Scan stays usable.
+                   Card.Matching = Function(Request) False
+                   Card.Online.Add(Card.Online(0))
+                   Test.ScanButton.PerformClick()
+                   Assert.Contains(Ui.Messages, Function(m) m.Contains("Exception"))
+                   Assert.True(Test.ScanButton.Enabled)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub OperatingObjectsAreAddedReadWrittenReleasedAndRemoved()
         Dim Card = TestCard.Start("version=123")
         Ui.Messages.Clear()
@@ -125,6 +146,30 @@ Public Class BacTestWindowTests
                    Assert.Equal({"Relay 2", "Dimmer Out 1"}, Test.ListView1.Items.Cast(Of ListViewItem)().Select(Function(r) r.Text).ToArray())
                End Sub)
         Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("Exception"))
+    End Sub
+
+    <Fact>
+    Public Sub ReadsOfFiftyAndWritesOf130ObjectsRunThroughTheirBatchPause()
+        Dim Card = TestCard.Start({"version=123", "bus=none"}.Concat(Enumerable.Range(1, 130).Select(Function(n) "object=" & n & ",1," & n & ",R" & n)).ToArray())
+        Ui.Messages.Clear()
+        Ui.Run(Sub()
+                   Dim Test = OperatingObjects(OpenTestWindow(), Enumerable.Range(0, 50).ToArray())
+                   Test.OneTimeToolStripMenuItem.PerformClick()
+                   Assert.Equal(Enumerable.Repeat("Off", 50), Values(Test).Select(Function(v) v.Split("="c)(1)))
+                   For Row = 50 To 129
+                       Test.ListBox1.SetSelected(Row, True)
+                   Next
+                   Test.AddObjects.PerformClick()
+                   For Each Item As ListViewItem In Test.ListView1.Items
+                       Item.Selected = True
+                   Next
+                   Test.RadioButton1.Checked = True
+                   Test.ComboBox1.SelectedIndex = 7
+                   Test.WriteValuesToolStripMenuItem.PerformClick()
+                   Assert.Equal(Enumerable.Repeat("On", 130), Values(Test).Select(Function(v) v.Split("="c)(1)))
+               End Sub)
+        Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("Exception"))
+        Assert.All(Card.Online, Sub(o) Assert.Equal(1.0F, o.Priorities(7)))
     End Sub
 
     <Fact>

@@ -45,6 +45,8 @@ Public Class CompareFormTests
                    Dim Bus = Column(Compare, 3)
                    Assert.Equal({"0x01000001 [1] Relay 1", "0x01000002 [2] Relay 2", "0x01000003 [3] Relay 3", "0x010010E0 [4320] Group 1", "0x010010E1 [4321] Group 2"}, Bus.Take(5).ToArray())
                    Assert.Equal(35, Bus.Length)
+                   ' The groups' readable IDs come from their own numbers.
+                   Assert.Equal({"010010E0", "010010E1"}, Compare.BusFileObjects.Cast(Of BacNetObject)().Where(Function(o) o.BNObject.ObjectNumber >= 4320).Take(2).Select(Function(o) o.BNObject.ReadableObjectType).ToArray())
 
                    Compare.rdbCurObjects1.Checked = True
                    Compare.rdbBusFile2.Checked = True
@@ -58,6 +60,11 @@ Public Class CompareFormTests
                    Compare.btnClearCompare.PerformClick()
                    Assert.Equal(Color.White, Back(1, 1))
                    Assert.Equal(Color.White, Back(3, 0))
+
+                   ' A shorter list replaces the whole column.
+                   Card.Bus.RemoveRange(2, Card.Bus.Count - 2)
+                   Compare.Button3.PerformClick()
+                   Assert.Equal(2, Column(Compare, 2).Length)
                    Compare.Hide()
                End Sub)
         Assert.DoesNotContain(Ui.Messages, Function(m) m.StartsWith("Error|"))
@@ -115,6 +122,9 @@ Public Class CompareFormTests
                    Assert.Equal(3, CInt(Reader.GetNumberOfRelays(Export, 2, False)))
                    Dim Dimmers(4) As Integer
                    Assert.False(Reader.GetDimmers(Dimmers, 0, Export, 2, 3))
+                   ' A dimmer pattern shorter than four leaves the rest at 1.
+                   Assert.True(Reader.GetDimmers(Dimmers, 0, Export.Replace("relay panel", "[DIM=0,0]"), 2, 3))
+                   Assert.Equal({-1, 0, 0, 1, 1}, Dimmers)
                    Dim Relays(3) As String
                    Reader.GetTheRelays(Relays, 1, 2, Export, 2, 0)
                    Assert.Equal({Nothing, "Relay 1", "Relay 2", "Relay 3"}, Relays)

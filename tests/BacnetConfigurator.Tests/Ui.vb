@@ -159,6 +159,23 @@ Public Module Ui
 End Module
 
 ''' <summary>
+''' A stand-in card that gives the requests Matching picks the reply Reply instead of its own,
+''' or no reply at all when Reply is Nothing, as a card that rejects or loses them.
+''' </summary>
+Public Class CardThatFails
+    Inherits CardStandIn.Card
+    Public Matching As Func(Of String, Boolean) = Function(Request) False
+    Public Reply As String
+
+    Public Overrides Function Answer(ByVal Request() As Byte) As List(Of Byte())
+        If Not Matching(Latin1.GetString(Request)) Then Return MyBase.Answer(Request)
+        Dim Replies As New List(Of Byte())
+        If Reply IsNot Nothing Then Replies.Add(Latin1.GetBytes(Reply))
+        Return Replies
+    End Function
+End Class
+
+''' <summary>
 ''' The card stand-in of stubs/, started in the test process on 127.0.0.2:47808 from its settings
 ''' file and the given overrides; a new one for each test that asks.
 ''' </summary>
@@ -166,8 +183,12 @@ Public Module TestCard
     Private Current As CardStandIn.Card
 
     Public Function Start(ParamArray Settings() As String) As CardStandIn.Card
+        Return Start(New CardStandIn.Card(), Settings)
+    End Function
+
+    Public Function Start(ByVal Card As CardStandIn.Card, ParamArray Settings() As String) As CardStandIn.Card
         If Current IsNot Nothing Then Current.Stop()
-        Current = New CardStandIn.Card()
+        Current = Card
         For Each Line In IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CardStandIn.settings"))
             Current.SetValue(Line)
         Next
