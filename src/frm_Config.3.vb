@@ -105,6 +105,7 @@ Partial Public Class frm_Config
 #End Region
             End If
         Catch ex As Exception
+            MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "Error")
         Finally
         End Try
 
@@ -647,7 +648,7 @@ Partial Public Class frm_Config
                 myBufString = myBufString & sendDeviceName(txtDevName.Text)
                 ' 9.3+ cards take the extra sendSetting block after the return address; the 8.x
                 ' layout ends right after the address.
-                myBufString = myBufString & "00" & sendReturnIP(txtLastReturnIP.Text)
+                myBufString = myBufString & "00" & sendReturnIP(txtRetIP_1.Text & "." & txtRetIP_2.Text & "." & txtRetIP_3.Text & "." & txtRetIP_4.Text)
                 myBufString = myBufString & sendSetting() & "0D"
 
                 Call PlaceIntoBuffer(0, myBufString, 0, 0)
@@ -657,6 +658,9 @@ Partial Public Class frm_Config
                 Next
                 SendAndWait_config(myBufString, 3, 2000)
                 Call displaySend(OutBufString)
+                ' The card's answer to the write, kept before the network commands below replace it.
+                Dim WriteFailed As Boolean = GotApplicationFlag
+                Dim WriteReply As String = ProxyApplicationString
 
 
                 If MyVerNumber > 114 Then
@@ -674,9 +678,10 @@ Partial Public Class frm_Config
                     End If
                 End If
 
-                ' Each Send* call above runs its own SendAndWait_config, so on cards above 114
-                ' this flag reflects the last command sent, not the main parameter write.
-                If Not GotApplicationFlag Then
+                ' Each Send* call above runs its own SendAndWait_config, so the outcome and the
+                ' settings string are those of the main parameter write, kept above.
+                If Not WriteFailed Then
+                    ProxyApplicationString = WriteReply
                     Clear_Form("Read")
                     decodeBACnetREAD(ProxyApplicationString)
                     btnWrite.Enabled = False
@@ -802,7 +807,7 @@ Partial Public Class frm_Config
 
                 myBufString = myBufString & sendBOP(txtBOP.Text)
                 myBufString = myBufString & sendDeviceName(txtDevName.Text)
-                myBufString = myBufString & "00" & sendReturnIP(txtLastReturnIP.Text) & "0D"
+                myBufString = myBufString & "00" & sendReturnIP(txtRetIP_1.Text & "." & txtRetIP_2.Text & "." & txtRetIP_3.Text & "." & txtRetIP_4.Text) & "0D"
 
                 Call PlaceIntoBuffer(0, myBufString, 0, 0)
                 myBufString = ""
@@ -825,7 +830,7 @@ Partial Public Class frm_Config
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "Error in Writing Settings")
         End Try
     End Sub
 

@@ -424,7 +424,6 @@ Partial Public Class frm_Config
                 txtRetIP_1.ForeColor = Color.Red
             Else
                 txtRetIP_1.ForeColor = Color.Green
-                txtLastReturnIP.Text = txtRetIP_1.Text + "." + txtRetIP_2.Text + "." + txtRetIP_3.Text + "." + txtRetIP_4.Text
             End If
         Else
             txtRetIP_1.ForeColor = Color.Yellow

@@ -8,15 +8,13 @@ Partial Public Class frm_Config
 
     Private Sub txtRetIP_2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtRetIP_2.TextChanged
         If txtRetIP_2.Text <> "" Then
-            ' Red marks a value over 255. The full address is rebuilt only when this octet is
-            ' valid. Yellow marks an empty octet.
+            ' Red marks a value over 255 and green a valid octet. txtLastReturnIP keeps the address
+            ' read from the card, which Check_Write_Button compares with the four octets. Yellow
+            ' marks an empty octet.
             If Convert.ToInt16(txtRetIP_2.Text) > 255 Or Convert.ToInt16(txtRetIP_2.Text) < 0 Then
                 txtRetIP_2.ForeColor = Color.Red
             Else
                 txtRetIP_2.ForeColor = Color.Green
-                ' All four octets are joined, so a blank octet leaves an empty part between the
-                ' dots.
-                txtLastReturnIP.Text = txtRetIP_1.Text & "." & txtRetIP_2.Text & "." & txtRetIP_3.Text & "." & txtRetIP_4.Text
             End If
         Else
             txtRetIP_2.ForeColor = Color.Yellow
@@ -47,7 +45,6 @@ Partial Public Class frm_Config
                 txtRetIP_3.ForeColor = Color.Red
             Else
                 txtRetIP_3.ForeColor = Color.Green
-                txtLastReturnIP.Text = txtRetIP_1.Text & "." & txtRetIP_2.Text & "." & txtRetIP_3.Text & "." & txtRetIP_4.Text
             End If
         Else
             txtRetIP_3.ForeColor = Color.Yellow
@@ -75,7 +72,6 @@ Partial Public Class frm_Config
                 txtRetIP_4.ForeColor = Color.Red
             Else
                 txtRetIP_4.ForeColor = Color.Green
-                txtLastReturnIP.Text = txtRetIP_1.Text & "." & txtRetIP_2.Text & "." & txtRetIP_3.Text & "." & txtRetIP_4.Text
             End If
         Else
             txtRetIP_4.ForeColor = Color.Yellow
@@ -190,6 +186,7 @@ Partial Public Class frm_Config
                     S = objFile.ReadLine
                 End If
             End While
+            objFile.Close()
 
             'Clean up Remove the html tags around the name
             If strRtrn <> "Not Match" And strRtrn.Length > 9 Then

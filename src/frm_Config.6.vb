@@ -19,11 +19,6 @@ Partial Public Class frm_Config
 
 
             btnUploadObjects.Enabled = False
-            ' Both lists are cleared before the confirmation, so they are empty even if the user
-            ' answers No.
-            BacnetObjectList.Clear()
-            ' Also erase the current compare objects
-            CompareForm.ClearColumn(1)
             Dim S As String
             S = "Warning! This will completely overwrite whatever objects are currently resident in the Bacnet Interface Card. Continue? (Y/N)"
             Dim MyResult As MsgBoxResult
@@ -33,6 +28,10 @@ Partial Public Class frm_Config
             ' Are we shure?
             Dim QuitFlag As Boolean = False
             If MyResult = MsgBoxResult.Yes Then
+                ' Both lists are cleared only once the user answers Yes.
+                BacnetObjectList.Clear()
+                ' Also erase the current compare objects
+                CompareForm.ClearColumn(1)
                 CompareForm.CurrentObjects1.Clear()
 
 
@@ -307,6 +306,7 @@ Partial Public Class frm_Config
                                             End If
                                             ' Set the pointer for the next string
                                             MyAddPage = MyAddPage + MyString.Length
+                                            MyPtr = MyPtr + MyString.Length
                                             ' Set the progress bar
                                             ProgressBar1.Value = ix
                                             lblProgDesc2.Text = "Total = " & TotBytes.ToString & " Bytes"
@@ -320,6 +320,7 @@ Partial Public Class frm_Config
                                                 ErrString = "Failed to Set Flash Control Bit 1 - Name Strings Enabled" & vbCrLf
                                                 ErrString = ErrString & "Aborting Upload. "
                                                 MsgBox(ErrString, MsgBoxStyle.OkOnly, "Error")
+                                                QuitFlag = True
                                             Else
                                                 ' Rebuild the online list from the contents of the Flash object list
                                                 If ReBuildInternalArrays() = False Then
@@ -355,12 +356,14 @@ Partial Public Class frm_Config
                                         ErrString = "Failed to Erase Flash Name Storage "
                                         ErrString = ErrString & "Aborting Upload."
                                         MsgBox(ErrString, MsgBoxStyle.OkOnly, "Error")
+                                        QuitFlag = True
                                     End If
                                 Else
                                     Dim ErrString As String
                                     ErrString = "Failed to Set Flash Control Bit 0 - Object List Enabled" & vbCrLf
                                     ErrString = ErrString & "Aborting Upload. "
                                     MsgBox(ErrString, MsgBoxStyle.OkOnly, "Error")
+                                    QuitFlag = True
                                 End If
                             End If
 
@@ -369,18 +372,21 @@ Partial Public Class frm_Config
                             ErrString = "Failed to Erase Flash Object Index Page "
                             ErrString = ErrString & "Aborting Upload."
                             MsgBox(ErrString, MsgBoxStyle.OkOnly, "Error")
+                            QuitFlag = True
                         End If
                     Else
                         Dim ErrString As String
                         ErrString = "Failed to Clear Flash Control Bits " & vbCrLf
                         ErrString = ErrString & "Aborting Upload. "
                         MsgBox(ErrString, MsgBoxStyle.OkOnly, "Error")
+                        QuitFlag = True
                     End If
                 Else
                     Dim ErrString As String
                     ErrString = "Failed to Disable Object Scanning in Card" & vbCrLf
                     ErrString = ErrString & "Aborting Upload. If necessary, Re-Initialize Card"
                     MsgBox(ErrString, MsgBoxStyle.OkOnly, "Error")
+                    QuitFlag = True
                 End If
 
                 ' Upload has completed, hide the progress display

@@ -225,9 +225,13 @@ Leave_Cool:
                 ' rows.
                 If MyResult = MsgBoxResult.Yes Or MyResult = MsgBoxResult.No Then
                     myReader = My.Computer.FileSystem.OpenTextFileReader(OpenCloneFileDialog.FileName)
-                    ReadCloneFile(myReader)
-                    myReader.Close()
-                    myReader.Dispose()
+                    ' The file is closed even when a malformed line makes ReadCloneFile throw.
+                    Try
+                        ReadCloneFile(myReader)
+                    Finally
+                        myReader.Close()
+                        myReader.Dispose()
+                    End Try
                     ' This must come before PerformClick, which raises Click only on a button that
                     ' can be selected, so a disabled button would ignore it.
                     Me.btnUploadObjects.Enabled = True

@@ -107,13 +107,19 @@ Public Class CardSettingsTests
                    Assert.Equal({"4321", "100", "Plant Room East"}, {Window.txtDevNo.Text, Window.txtBOP.Text, Window.txtDevName.Text})
                    Assert.Equal("10.1.2.3", Window.txtLastReturnIP.Text)
                    Assert.Equal("8", Window.txtCardSetupFlag.Text)
+                   Assert.Equal(4321, Card.DeviceNumber)
+                   Assert.Equal(100, Card.BaseNumber)
+                   Assert.Equal("Plant Room East", Card.DeviceName.Trim())
+                   Assert.Equal("10.1.2.3", Card.ReturnIP)
+                   Assert.Equal(8, Card.SetupFlag)
+                   Assert.True(Card.Resets >= 2)
+                   ' An edit of the return address alone is written too.
+                   Window.txtRetIP_4.Text = "4"
+                   Assert.True(Window.btnWrite.Enabled)
+                   Window.btnWrite.PerformClick()
+                   Assert.Equal("10.1.2.4", Window.txtLastReturnIP.Text)
                End Sub)
-        Assert.Equal(4321, Card.DeviceNumber)
-        Assert.Equal(100, Card.BaseNumber)
-        Assert.Equal("Plant Room East", Card.DeviceName.Trim())
-        Assert.Equal("10.1.2.3", Card.ReturnIP)
-        Assert.Equal(8, Card.SetupFlag)
-        Assert.True(Card.Resets >= 2)
+        Assert.Equal("10.1.2.4", Card.ReturnIP)
     End Sub
 
     <Fact>
@@ -129,19 +135,25 @@ Public Class CardSettingsTests
                    Window.NetNumber.Text = "4660"
                    Window.SkipVIDError.Checked = True
                    Window.btnWrite.PerformClick()
+                   Assert.Equal({"255.240.255.0", "192.168.1.60", "1", "4660", "1"}, {Card.SubnetMask, Card.IPMask, Card.NetFlag.ToString, Card.NetNumber.ToString, Card.SkipFlag.ToString})
+                   Assert.Single(Ui.Messages.Where(Function(m) m.EndsWith("|Successfully Wrote Parameters")))
+                   ' The write as Exit's OK sends it: the form shows the card's answer to the write,
+                   ' not to the last network command.
+                   Window.txtDevName.Text = "North"
+                   Ui.CallPrivate(Window, "uploadSetting_9_3")
+                   Assert.Equal({"1000", "North", "123"}, {Window.txtDevNo.Text, Window.txtDevName.Text, Window.txtVer.Text})
                End Sub)
-        Assert.Equal({"255.240.255.0", "192.168.1.60", "1", "4660", "1"}, {Card.SubnetMask, Card.IPMask, Card.NetFlag.ToString, Card.NetNumber.ToString, Card.SkipFlag.ToString})
-        Assert.Single(Ui.Messages.Where(Function(m) m.EndsWith("|Successfully Wrote Parameters")))
         Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("did not Upload"))
     End Sub
 
     <Fact>
     Public Sub WriteOnAn85CardSendsTheShortFrame()
-        Dim Card = TestCard.Start("version=8.5", "setup=3")
+        Dim Card = TestCard.Start("version=8.5", "setup=3", "returnip=10.1.2.3")
         Ui.Run(Sub()
                    Dim Window = TestCard.Connect(Ui.MainWindow())
                    Assert.Equal("Write 8.5 - 9.2", Window.btnWrite.Text)
                    Window.txtDevName.Text = "East"
+                   Window.txtRetIP_4.Text = "9"
                    Window.btnWrite.PerformClick()
                    Assert.Equal("East", Window.txtDevName.Text)
                End Sub)
@@ -149,6 +161,7 @@ Public Class CardSettingsTests
         Assert.Equal(8 + 1 + 8 + 8 + 24 + 1 + 8 + 1, WriteFrame.Length)
         Assert.Equal(3, Card.SetupFlag)
         Assert.Equal("East", Card.DeviceName.Trim())
+        Assert.Equal("10.1.2.9", Card.ReturnIP)
     End Sub
 
     <Fact>

@@ -109,6 +109,38 @@ Public Class ObjectListTests
         Assert.Equal("1000", Saved(Array.IndexOf(Saved, "[DEVICE NUMBER]") + 1))
     End Sub
 
+    <Fact>
+    Public Sub DescriptionsBeyondAFlashPageGoOnTheNextPage()
+        Dim Card = TestCard.Start({"version=123", "bus=none"}.Concat(Enumerable.Range(1, 70).Select(Function(n) "object=" & n & ",1," & n & ",R" & n)).ToArray())
+        Ui.Messages.Clear()
+        Ui.Run(Sub()
+                   Dim Window = Rebuilt()
+                   For Row = 0 To 69
+                       Window.objEditLV.Rows(Row).Cells("objDesc").Value = New String(ChrW(65 + Row Mod 26), 240)
+                   Next
+                   Upload(Window)
+               End Sub)
+        Assert.Contains(Ui.Messages, Function(m) m.EndsWith("|Upload of Objects Complete!"))
+        ' 67 descriptions fill 16080 bytes of page 9; the 68th would pass 16300, so it starts page 10.
+        Assert.Equal({&H3D, &HE0, 9, 240, 0, 0, 10, 240}, Card.Flash(8).Skip(66 * 4).Take(8).Select(Function(b) CInt(b)).ToArray())
+        Assert.Equal(New String("P"c, 240), CardStandIn.Card.Latin1.GetString(Card.Flash(10), 0, 240))
+    End Sub
+
+    <Fact>
+    Public Sub UploadThatTheCardRefusesIsNotReportedComplete()
+        Dim Card As New CardThatFails With {.Reply = "NO"}
+        TestCard.Start(Card, "version=123")
+        Ui.Messages.Clear()
+        Ui.Run(Sub()
+                   Dim Window = Rebuilt()
+                   ' The card refuses to stop its object scanning.
+                   Card.Matching = Function(Request) Request.StartsWith("EDITLCD" & vbCr & "A" & Chr(0))
+                   Upload(Window)
+               End Sub)
+        Assert.Contains(Ui.Messages, Function(m) m.StartsWith("Error|Failed to Disable Object Scanning in Card"))
+        Assert.DoesNotContain(Ui.Messages, Function(m) m.EndsWith("|Upload of Objects Complete!"))
+    End Sub
+
     ''' <summary>
     ''' A clone file made by uploading from a card of device 1000 with one description.
     ''' </summary>
