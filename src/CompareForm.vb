@@ -966,9 +966,11 @@ LoadNextObject:
         CreateAndSort(InColl)
         AddRowsIfNecessary(InColl)
         ' The column pair is emptied first, so rows left from a longer earlier list hold no entries.
+        Dim NumberCell, NameCell As Integer
+        GetColumnIndices(WhichColumn, NumberCell, NameCell)
         For Each Row As DataGridViewRow In dgvComparison.Rows
-            Row.Cells(WhichColumn * 2 - 2).Value = Nothing
-            Row.Cells(WhichColumn * 2 - 1).Value = Nothing
+            Row.Cells(NumberCell).Value = Nothing
+            Row.Cells(NameCell).Value = Nothing
         Next
         AddColumnData(InColl, WhichColumn)
     End Sub
