@@ -87,7 +87,6 @@ Public Class BacTest
     Public Sub sendWhoIs(Optional ByVal GlobalVal As Boolean = True, Optional ByVal Dadr As Boolean = False, Optional ByVal Sadr As Boolean = False)
         Dim y As Integer
         Dim SendString As String = ""
-        Dim DeviceFound As Boolean
         Try
             ' Disabled while waiting because SendAndWait pumps events and a second click would
             ' start a nested request. Finally re-enables it even after the early Exit Sub.
@@ -120,7 +119,6 @@ Public Class BacTest
             Dim FDadr As String = ""
             Dim FSadr As String = ""
             Dim F0 As String = ""
-            Dim j As Integer
             If frm_Config.USEDADR.CheckState = CheckState.Checked Then
                 ' Control flags add up: 32 alone gives "20", 8 alone gives "08", and both give
                 ' "28". The "ff" in F0 is appended only in the 32 case.
@@ -298,7 +296,7 @@ Public Class BacTest
     End Sub
     Public Sub scanBACnetObject(Optional ByVal DontUseBacnetObjects As Boolean = False, Optional ByVal ForR As Short = 0, Optional ByVal BuildingClone As Boolean = False, Optional ByRef pgb As ProgressBar = Nothing)
 
-        Dim d, p, t As Integer
+        Dim p, t As Integer
 
         Try
 
@@ -328,8 +326,6 @@ Public Class BacTest
                 RCVDText.Text = ""
                 TextString = ""
                 ObjectCounter = 0
-                Dim MainProgBar As ProgressBar
-                MainProgBar = pgb
 
 
                 'First, add the scanned device itself to the list
@@ -453,8 +449,6 @@ Public Class BacTest
                 Else
                     'Populate Export BACnet List
 
-                    Dim rslt As DialogResult
-                    Dim NewUserMessage As String = ""
 
                     frm_Config.ProgressBar1.Visible = True
                     frm_Config.lblProgBarDesc.Visible = True
@@ -535,7 +529,6 @@ Public Class BacTest
             Dim Tcount As Integer
             Dim CURR, [TYPE] As Long
             Dim ADDR As Integer
-            Dim NUM As Long
             Dim FirstPart As Integer
             Dim x As Integer
             Dim T As String
@@ -573,7 +566,6 @@ Public Class BacTest
                         ProxyApplicationString = Microsoft.VisualBasic.Right(ProxyApplicationString, ProxyApplicationString.Length - 2)
                         T = ""
                         [TYPE] = Val("&h" + Microsoft.VisualBasic.Left(ProxyApplicationString, 4))
-                        NUM = Val(frm_Config.txtBOP.Text)
                         CURR = [TYPE]
                         ADDR = Val("&h" + Mid(ProxyApplicationString, 5, 2))
                         FirstPart = Val("&h" + Mid(ProxyApplicationString, 7, 2))
@@ -998,12 +990,11 @@ Public Class BacTest
     ''' </summary>
     Public Sub DoTheRead(Optional ByVal callerID As String = "BacTest")
         Dim FirstPass As Boolean
-        Dim LGobJ, MoveToTop, OperatingObjectPointer, Loopsremaining As Integer
+        Dim LGobJ, MoveToTop, OperatingObjectPointer As Integer
         Dim MaxRead As Integer = 50
         Dim ObjT As BacNetObject
         Dim Cmd As String
         Dim l As Integer
-        Dim RemainderObjects As Integer
         Dim RetryGetCount As Integer = 0
 
         Try
@@ -1022,8 +1013,6 @@ Public Class BacTest
 
                 XmitLabel.Image = ImageList1.Images(4)
                 FillSelectedList(callerID)
-                RemainderObjects = SelectedOperatingList.Count Mod MaxRead 'reset the remaining object counter
-                Loopsremaining = Int(SelectedOperatingList.Count / MaxRead) 'reset the total transmits of 50
                 Dim Waitinterval As Integer = 0
                 Dim ElCount As Integer = 0 'This is number of objects per 50 group, not total number!!
 
@@ -1363,7 +1352,6 @@ Public Class BacTest
     Private Sub WriteValuesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WriteValuesToolStripMenuItem.Click, ReleasePriorityToolStripMenuItem.Click
         Dim FirstPass, ValueToAdd As Boolean
         Dim tClick As ToolStripMenuItem
-        Dim Loopsremaining As Integer
         Dim MaxRead As Integer = 130
         Dim Cmd As String = ""
         tClick = sender
@@ -1376,7 +1364,6 @@ Public Class BacTest
         Dim LGobJ, OperatingObjectPointer, l As Integer
         Dim ObjT As BacNetObject
         Dim Ftime As Single
-        Dim Waitinterval As Integer
         Dim ElCount As Integer 'This is number of objects per group, not total number!!
         Dim Toolow As Integer
         Try
@@ -1393,10 +1380,7 @@ Public Class BacTest
             DoAWrite = True
 
             Toolow = 0
-            Dim RemainderObjects As Integer = SelectedOperatingList.Count Mod MaxRead 'reset the remaining object counter
-            Loopsremaining = Int(SelectedOperatingList.Count / MaxRead) 'reset the total transmits
 
-            Waitinterval = 0
             ElCount = 0
             For LGobJ = 1 To SelectedOperatingList.Count
                 ElCount = ElCount + 1
@@ -1467,7 +1451,6 @@ Public Class BacTest
                     Do While WaitTimerFlag
                         System.Windows.Forms.Application.DoEvents()
                     Loop
-                    Waitinterval = 0
                     WaitTimer.Enabled = False
                 End If
                 Application.DoEvents()
@@ -1483,7 +1466,6 @@ Public Class BacTest
             Do While WaitTimerFlag
                 System.Windows.Forms.Application.DoEvents()
             Loop
-            Waitinterval = 0
             WaitTimer.Enabled = False
             FirstPass = True 'all done
             For OperatingObjectPointer = 1 To BacTestModule.InvokeIDArrayPointer
@@ -1685,7 +1667,7 @@ Public Class BacTest
     Public Function GetBacnetString(ByVal Istr As String, Optional ByVal AllowMessage As Boolean = True)
         Dim CL As Integer = 0
         Dim T As Integer = 0
-        Dim ByteString(), bytestyack() As Byte
+        Dim ByteString() As Byte
         Dim z As Integer = 0
         GetBacnetString = 0
         RCVDText.Text &= GetReadableHexString(Istr) & vbCrLf
@@ -1752,7 +1734,6 @@ Public Class BacTest
             Dim FDadr As String = ""
             Dim FSadr As String = ""
             Dim F0 As String = ""
-            Dim j As Integer
             If frm_Config.USEDADR.CheckState = CheckState.Checked Then
                 AddressControl = AddressControl + 32
                 FDadr = "ffff00"

@@ -36,7 +36,6 @@ Public Class CompareForm
         Dim Objectdata(32) As String
         Dim IsSwitch As Boolean
         Dim objcount, pbase As Long
-        Dim junknum As Integer
 
         Dim BoardClass As BoardDescription
         Dim GetBusInfo As New GetBusInfo
@@ -82,7 +81,6 @@ Public Class CompareForm
                     GoTo LoadNextObject
             End Select
             BoardClass = New BoardDescription
-            If Xtype = 5 Then junknum = 0
 
             BoardClass.MyBRD.Dimmers = New Integer(4) {}
             Boardnum = Boardnum + 1
@@ -257,9 +255,8 @@ LoadNextObject:
         Return 0
     End Function
     Private Function GetTotalObjectsFromBoards() As Integer
-        Dim TheCount As Integer = 0
         BusFileObjects.Clear()
-        Dim j, r, boardnum, i, ObjType As Integer
+        Dim r, boardnum, i, ObjType As Integer
         Dim Board1 As BoardDescription
         Dim obj As BacNetObject
         Try
@@ -267,7 +264,6 @@ LoadNextObject:
                 Board1 = CType(Boards(boardnum), BoardDescription)
                 For i = 1 To Board1.MyBRD.MaxRelays
 
-                    TheCount = TheCount + 1
 
                     ' Only panel types 2, 3, 4, 5, 7 and 8 reach Boards, so every board gets an
                     ' ObjType here.
@@ -293,17 +289,14 @@ LoadNextObject:
                 ' A dimmer board adds 4 output objects and 4 input objects after its relays.
                 If Board1.MyBRD.IsDimmer = True Then
                     For r = 1 To 4
-                        TheCount = TheCount + 1
                         Dim obj1 As New BacNetObject
                         ObjType = 1
                         GetObjectNumberFromBoard(Board1, obj1, r, ObjType)
                         BusFileObjects.Add(obj1, obj1.BNObject.ObjectNumber.ToString)
 
                         Dim obj2 As New BacNetObject
-                        TheCount = TheCount + 1
                         ObjType = 2
                         GetObjectNumberFromBoard(Board1, obj2, r, ObjType)
-                        If obj2.BNObject.ObjectNumber = 1075 Then j = 0
                         BusFileObjects.Add(obj2, obj2.BNObject.ObjectNumber.ToString)
                     Next
 
@@ -947,7 +940,6 @@ LoadNextObject:
                 ' number throws here. That object is dropped and the first one kept.
                 IColl.Add(NewBacNetObject, NewBacNetObject.BNObject.ObjectNumber.ToString)
             Catch ex As Exception
-                Dim zz = 0
             End Try
 
 

@@ -289,7 +289,7 @@ away:
 
     Public Overloads Function GetThisIP() As IPAddress
         'this returns the address of this machine
-        Dim ipHe As IPHostEntry, x As String, IPk As IPAddress
+        Dim ipHe As IPHostEntry, x As String
         Dim ipa As IPAddress = Nothing
         Try
             ' Looks up this host's name in DNS and takes the first address, which can be IPv6 or
@@ -297,7 +297,6 @@ away:
             x = Dns.GetHostName()  'get a string of this machine's name
             ipHe = Dns.GetHostEntry(x)
 
-            IPk = ipHe.AddressList(0)
 
             'This gets the IP from the name, which we can put into the list possibly as a dynamic variable
             ipa = IPAddress.Parse(ipHe.AddressList(0).ToString)

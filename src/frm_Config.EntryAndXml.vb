@@ -161,7 +161,6 @@ Partial Public Class frm_Config
         Dim i As Integer
         Dim iCount As Integer = 0
         Dim iDec As Integer = 0
-        Dim iHex, iStr As String
         Dim hDM As String = GetReadableCharacterFromHex(strSend)
 
         txtCommStatus.Visible = True
@@ -178,9 +177,7 @@ Partial Public Class frm_Config
             txtRecDec.SelectionColor = Color.Red
             Application.DoEvents()
             txtRecHex.AppendText(strSend.Substring(i, 2) + " ")
-            iHex = strSend.Substring(i, 2)
             If iCount < Len(hDM) Then
-                iStr = hDM.Substring(iCount, 1)
                 ' Control characters that would break the line are shown as "#" so the text column
                 ' stays aligned with the hex column.
                 If hDM.Substring(iCount, 1) = vbCr Or hDM.Substring(iCount, 1) = vbFormFeed Or hDM.Substring(iCount, 1) = vbVerticalTab Or hDM.Substring(iCount, 1) = vbLf Then

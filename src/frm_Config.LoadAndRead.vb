@@ -473,7 +473,6 @@ Partial Public Class frm_Config
         End Select
     End Sub
     Public Sub Local_Network_Read()
-        Dim computerProperties As IPGlobalProperties = IPGlobalProperties.GetIPGlobalProperties()
         'Get current machine name
         Dim CPU_HOSTNAME As String
         Dim CPU_ADDRESS As IPAddress() 'IP Address
@@ -529,8 +528,6 @@ Partial Public Class frm_Config
             resetBACnet("")
             ForcedRebuildWithoutUpload = False
         End If
-        Dim tmpEventArg As EventArgs
-        tmpEventArg = Nothing
         ' Inputs stay disabled during the read and are re-enabled afterwards whether it worked or
         ' not. "Enable" without "ALL" leaves btnExit as it is.
         Disable_Enable_Input("Disable")
@@ -569,8 +566,6 @@ Partial Public Class frm_Config
         ' The frame sent is "EDITLCD", CR, command letter, checksum character, CR.
         strOutString = "EDITLCD" & vbCr & strOutString
         SendAndWait_config(strOutString, 1, 2000)
-        Dim TmpString As String
-        TmpString = ProxyApplicationString
         ' ProxyApplicationString is read after SendAndWait_config returns. Its first 4 characters
         ' are parsed as hex, so "0012" gives 18. Text that does not start with hex digits gives 0
         ' through Val.
@@ -588,8 +583,6 @@ Partial Public Class frm_Config
         strOutString = strOutString & Chr(Checksum) & vbCr
         strOutString = "EDITLCD" & vbCr & strOutString
         SendAndWait_config(strOutString, 1, 2000)
-        Dim TmpString As String
-        TmpString = ProxyApplicationString
         ' Only the first two reply characters count, and any nonzero value means the option is on.
         MyValue = Val("&h" & Microsoft.VisualBasic.Left(ProxyApplicationString, 2))
         ' With SetSkipFlag, the checkbox is set from the card and the result is read back from it.
@@ -626,8 +619,6 @@ Partial Public Class frm_Config
         strOutString = strOutString & Chr(Checksum) & vbCr
         strOutString = "EDITLCD" & vbCr & strOutString
         SendAndWait_config(strOutString, 1, 2000)
-        Dim TmpString As String
-        TmpString = ProxyApplicationString
         MyValue = Val("&h" & Microsoft.VisualBasic.Left(ProxyApplicationString, 2))
         ' This follows the same rule as GetSkipObjectNotSupportedFlag, for the "H" query and the
         ' UseNet checkbox.

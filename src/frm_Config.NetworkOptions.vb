@@ -30,7 +30,6 @@ Partial Public Class frm_Config
 
         sAddr = ProxyApplicationString
 
-        sToSend = Mid(sAddr, 1, 2) & "." & Mid(sAddr, 3, 2) & "." & Mid(sAddr, 5, 2) & "." & Mid(sAddr, 7, 2)
 
         'setup Ip address for server.
         IP4.Text = Val("&h" & Mid(sAddr, 1, 2))
@@ -63,7 +62,6 @@ Partial Public Class frm_Config
 
         sAddr = ProxyApplicationString
 
-        sToSend = Mid(sAddr, 1, 2) & "." & Mid(sAddr, 3, 2) & "." & Mid(sAddr, 5, 2) & "." & Mid(sAddr, 7, 2)
 
         'setup subnet mask.
         SubNet4.Text = Val("&h" & Mid(sAddr, 1, 2))

@@ -143,8 +143,6 @@ Partial Public Class frm_Config
                             End If
 
                             ' Upload to the Card
-                            Dim AddrPtr As Integer
-                            AddrPtr = 0
                             ProgressBar1.Visible = True
                             lblProgBarDesc.Visible = True
                             lblProgBarDesc.Text = "Uploading Object List"
@@ -220,7 +218,6 @@ Partial Public Class frm_Config
                             ' The object list is in RAM and In EEPROM
                             ' Now, create the string index
                             ' Form the Name string
-                            Dim CurrentString As Integer
                             Dim MyDataPage As Integer
                             Dim MyIndexPage As Integer
                             Dim TotBytes As Integer
@@ -229,12 +226,10 @@ Partial Public Class frm_Config
                                 ' are written. The string flag, value 2, waits until every string
                                 ' and index entry has been sent.
                                 If SetOrClearFlashBits(1, True) = True Then
-                                    CurrentString = GoodRow
                                     MyIndexPage = 8
                                     MyDataPage = 9
                                     '   Set the Flash ctrl bits - First erase the index Flash page
                                     ' Flash page is 32 for Strings
-                                    AddrPtr = 0
                                     lblProgBarDesc.Visible = True
                                     lblProgBarDesc.Text = "Erasing String Index Page Of Flash"
                                     If EraseFlash(32) = True Then
@@ -464,8 +459,6 @@ Partial Public Class frm_Config
         OutString = ""
 
         ' There are two pages to choose from, either Obj list or string data
-        Dim ReturnVal As String
-        ReturnVal = ""
         If Page = 0 Or Page = 32 Then
             ' Chr(66 + Page) is the checksum of the two bytes before it, since Asc("B") is 66 and
             ' the sum is Asc("B") + Page. Page 32 gives 98. Any page other than 0 or 32 sends

@@ -574,7 +574,6 @@ Partial Public Class frm_Config
 
                     ' Allow up to 20 seconds for the card to rebuild and answer.
                     Call SendAndWait_config(AppString, 1, 20000) 'set to 20 seconds
-                    Dim intObjectNumb As Integer = 0
                     ' A set timer flag means the card answered. A "BAD COMM" reply means the card
                     ' is reachable but its panel hardware is not responding.
                     If SendApplicationTimerFlag = True Then 'Mystery Error
