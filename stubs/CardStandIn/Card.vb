@@ -1,6 +1,6 @@
 ' A stand-in for the BACnet/IP interface card that BacnetConfigurator configures: not the card's
 ' firmware, only a plain UDP peer that answers the program's frames from its own state, held in
-' memory, as ../shared/card-protocol.md describes them.
+' memory.
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text

@@ -1,7 +1,7 @@
 Imports BacnetConfigurator
 
 ''' <summary>
-''' Job 14's password and jobs 20 to 27: the BACnet Test window against the stand-in, and the rules
+''' The Setting tab's password and the BACnet Test window against the stand-in, and the rules
 ''' it rests on.
 ''' </summary>
 Public Class BacTestWindowTests

@@ -1,7 +1,8 @@
 Imports BacnetConfigurator
 
 ''' <summary>
-''' Jobs 8 to 12 on the Simple Test tab against the stand-in, and the BACnet codec's rules.
+''' Who-Is, I-Am, the scan and the object values on the Simple Test tab against the stand-in, and the
+''' BACnet codec's rules.
 ''' </summary>
 Public Class BacnetTests
 

@@ -1,8 +1,8 @@
 Imports BacnetConfigurator
 
 ''' <summary>
-''' Jobs 3 to 7 and 13: reading and writing the card's settings against the stand-in, and the
-''' rules they rest on.
+''' Reading and writing the card's settings against the stand-in, the network panel and Data Capture,
+''' and the rules they rest on.
 ''' </summary>
 Public Class CardSettingsTests
 

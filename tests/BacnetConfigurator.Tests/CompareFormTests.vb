@@ -1,7 +1,7 @@
 Imports BacnetConfigurator
 
 ''' <summary>
-''' Job 19, the Compare form opened from the Create Object List tab, and the rules it rests on:
+''' The Compare form opened from the Create Object List tab, and the rules it rests on:
 ''' the bus export reader and the comparison's marking.
 ''' </summary>
 Public Class CompareFormTests

@@ -2,7 +2,7 @@ Imports System.Diagnostics
 Imports BacnetConfigurator
 
 ''' <summary>
-''' Job 6, Exit. Closing the main window ends its whole process, so each case runs the program in
+''' Exit. Closing the main window ends its whole process, so each case runs the program in
 ''' a process of its own: this test assembly started as a program (ExitDriver) against the
 ''' stand-in that the test runs.
 ''' </summary>

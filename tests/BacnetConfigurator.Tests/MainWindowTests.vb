@@ -2,7 +2,7 @@ Imports System.IO
 Imports BacnetConfigurator
 
 ''' <summary>
-''' Jobs 1, 2 and the texts of job 14: the main window's start, its target entry and its Setting tab.
+''' The main window's start, its target entry and the texts of its Setting tab.
 ''' </summary>
 Public Class MainWindowTests
 

@@ -1,7 +1,7 @@
 Imports BacnetConfigurator
 
 ''' <summary>
-''' Jobs 15 to 19: the object list built, uploaded into the stand-in's flash, cloned and compared,
+''' The object list built, uploaded into the stand-in's flash, cloned and compared,
 ''' and the rules they rest on.
 ''' </summary>
 Public Class ObjectListTests
