@@ -545,7 +545,7 @@ Public Class BacTest
             FormEdit()
 
             ' Request for entry q: lead byte &H36, ForR as one byte, then q as two bytes.
-            j = "36" & Get2DigitHex(CInt(ForR)) & frm_Config.GetXDigitHex(q, 4)
+            j = "36" & Get2DigitHex(ForR) & frm_Config.GetXDigitHex(q, 4)
             ' The last byte is a checksum: the sum of every byte before it, since &H36 is 54. For
             ' ForR 1 and q 300 (hex 012C) that is 54 + 1 + 1 + 44 = 100, sent as "64". Changing
             ' the lead byte or the field layout means changing this sum too.
@@ -1748,7 +1748,7 @@ Public Class BacTest
                 Dim AA() As String = frm_Config.SADRValue.Text.Split(":")
                 FSadr = FSadr & ReturnXDigitHex(AA.Length, 2)
                 For lnum = 0 To AA.Length - 1
-                    FSadr = FSadr & ReturnXDigitHex(Val("&h" & AA(lnum).ToString), 2)
+                    FSadr = FSadr & ReturnXDigitHex(Val("&h" & AA(lnum)), 2)
                 Next
             End If
             Dim FCNTRL As String

@@ -319,7 +319,7 @@ LoadNextObject:
         ' outputs and inputs start unnamed and get the generated name below.
         If ObjType < 1 Or ObjType > 2 Then
             If brd.MyBRD.RelayStrings(i) IsNot Nothing Then
-                mnewobj.BNObject.ObjectName = CStr(brd.MyBRD.RelayStrings(i))
+                mnewobj.BNObject.ObjectName = brd.MyBRD.RelayStrings(i)
             Else
                 mnewobj.BNObject.ObjectName = ""
             End If
@@ -807,7 +807,7 @@ LoadNextObject:
                 FormEdit()
 
 
-                PlaceIntoBuffer(0, CStr("44202020202020202020202020202020202020202020202020202020202020202020202020202020202020202020202020200D"), 0, 0)
+                PlaceIntoBuffer(0, "44202020202020202020202020202020202020202020202020202020202020202020202020202020202020202020202020200D", 0, 0)
                 For xc As Integer = 0 To (OutBufPtr - 1)
                     CommandString = CommandString & Chr(OutBuf(xc))
                 Next

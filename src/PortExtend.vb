@@ -109,7 +109,7 @@ Public Class PortExtend
                     SavedOriginalTCPIP = TCPIPPort
                     SavedOriginalRemote = RemotePort
 
-                    RemotePort = CInt(BacTestModule.SystemParams.ConnectionPort)
+                    RemotePort = BacTestModule.SystemParams.ConnectionPort
                     TCPIPPort = RemotePort
                     TCPIPSendAddress = IPAddress.Parse(BacTestModule.SystemParams.ConnectionIP)
                     TCPIPSendPoint = New IPEndPoint(TCPIPSendAddress, RemotePort)

@@ -207,7 +207,7 @@ Partial Public Class frm_Config
         Dim i As Integer
         Dim iCount As Integer = 0
         Dim iDec As Integer = 0
-        Dim dispRec As String = CStr(GetReadableHexString(strReceive))
+        Dim dispRec As String = GetReadableHexString(strReceive)
 
         txtCommStatus.Visible = True
         txtCommStatus.ForeColor = Color.Red
