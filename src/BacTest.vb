@@ -656,14 +656,14 @@ Public Class BacTest
                 ObTypeS = "DEV"
 
 
-            Case Is < 1017
+            Case Is < CompareForm.DimOutBase
                 'Bop cards
                 tnum = (Innum - 1) / 8 + 1
                 Innum = Innum + CardOffset
                 If AddType Then Innum = Innum + BOPObject ' BOP
                 tstr = "LCP " & LNumRaw.ToString & ":" & AbsNumRaw.ToString
                 ObTypeS = "BOP"
-            Case Is < 1525
+            Case Is < CompareForm.DimInBase
                 'dmmv IN
 
 
@@ -674,21 +674,21 @@ Public Class BacTest
                 tstr = "LCP " & LNumRaw.ToString & ": Dim Out " & AbsNumRaw.ToString
                 ObTypeS = "AOP"
 
-            Case Is < 2033
+            Case Is < CompareForm.PCC1Base
                 'dmmv OUT
                 tnum = [Int]((Innum - 1524 - 1) / 4 + 1)
                 ' No type is added here because AIPObject is 0.
                 Innum = 0 + Innum + INDexInt
                 tstr = "LCP " & LNumRaw.ToString & ": Dim In " & AbsNumRaw.ToString
                 ObTypeS = "AIP"
-            Case Is < 2160
+            Case Is < CompareForm.PCC3Base
                 'SC Present Value 1-135
                 tnum = [Int](Innum - 2032 - 1 + 1)
                 Innum = 0 + Innum + INDexInt
                 tstr = "PC " & AbsNumRaw.ToString & " @ " & tnum.ToString
                 ObTypeS = "AIP"
 
-            Case Is < 2541
+            Case Is < CompareForm.SwitchBase
                 'SC Switch Info
                 tnum = [Int]((Innum - 2159 - 1) / 3 + 1)
 
@@ -696,7 +696,7 @@ Public Class BacTest
                 tstr = "PC " & AbsNumRaw.ToString & " @ " & tnum.ToString
                 ObTypeS = "AIP"
 
-            Case Is < 4319
+            Case Is < CompareForm.GroupBase
                 'SW's: test
                 tnum = [Int]((Innum - 2540 - 1) / 14 + 1)
 

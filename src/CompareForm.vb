@@ -327,34 +327,34 @@ LoadNextObject:
 
         Select Case ObjType
             Case 0
-                devoffset = 16777216                '&H1000000
-                basev = 1
+                devoffset = BacTest.BOPObject
+                basev = RelayBase
                 multiplier = 8                          'multiplier for relay
             Case 1
-                devoffset = 4194304                 '&H400000
+                devoffset = BacTest.AOPObject
                 basev = DimOutBase                      'dimmer output offset
                 multiplier = 4                      'multiplier for relay
             Case 2
-                devoffset = 0
+                devoffset = BacTest.AIPObject
                 basev = DimInBase                       'dimmer input offset
                 multiplier = 4                          'multiplier for relay
             Case 3
-                devoffset = 0
+                devoffset = BacTest.AIPObject
                 basev = PCC1Base                                        'PCC1 input
                 multiplier = 1
             Case 4
-                devoffset = 0
+                devoffset = BacTest.AIPObject
                 basev = PCC3Base                        'Current Sensing
                 multiplier = 3
             Case 5
-                devoffset = 16777216
+                devoffset = BacTest.BOPObject
                 basev = SwitchBase                                  'Switch Output
                 ' Example for a switch output at Address 1 with i = 15: panelnum = 0 + Int(14 /
                 ' 14) = 1 and relaynum = 0, so the number is 2541 + 14 = 2555.
                 multiplier = 14
                 pmax = 14
             Case 6
-                devoffset = 16777216
+                devoffset = BacTest.BOPObject
                 basev = GroupBase
                 multiplier = 0
                 pmax = 1
@@ -515,16 +515,16 @@ LoadNextObject:
                 Select Case frobj
                     Case "DEV"
                         Ot = 8
-                        base = 33554432
+                        base = BacTest.DEVObject
                     Case "BOP"
                         Ot = 4
-                        base = &H1000000
+                        base = BacTest.BOPObject
                     Case "AOP"
                         Ot = 1
-                        base = &H400000
+                        base = BacTest.AOPObject
                     Case "AIP"
                         Ot = 0
-                        base = &H0
+                        base = BacTest.AIPObject
                 End Select
                 ' The key is ObjNum + base as 8 hex digits, for example BOP 25 gives "01000019". A
                 ' repeated key throws into the Catch below.

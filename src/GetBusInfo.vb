@@ -133,7 +133,7 @@ Public Class GetBusInfo
                 Str = Mid$(BFString, NewestPos, NewStart - NewestPos)
 
                 If IsNumeric(Str) Then
-                    If Val(Str) = 13 Then 'Board Type of the outstation itself. return multiplexer type board
+                    If Val(Str) = Bus1.BusBoardType Then 'Board Type of the outstation itself. return multiplexer type board
                         NewestPos = NewStart + 2
                         GetBusItemType = Mid$(BFString, NewestPos, InStr(NewestPos, BFString, vbCrLf) - NewestPos)
                         Exit Function
