@@ -173,7 +173,7 @@ LoadNextObject:
         AddColumnData(BusFileObjects, 3)
     End Sub
 
-    Private Sub BusFileDatagrid_SortCompare(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewSortCompareEventArgs) Handles AuxiliaryDataGrid.SortCompare
+    Private Sub AuxiliaryDataGrid_SortCompare(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewSortCompareEventArgs) Handles AuxiliaryDataGrid.SortCompare
         Dim ItsHex As Boolean
         If e.Column.Name = "OBNum" Then ItsHex = True Else ItsHex = False
         ItsHex = False

@@ -382,7 +382,7 @@ Partial Public Class frm_Config
 
 
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBACnetTest.Click
+    Private Sub btnBACnetTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBACnetTest.Click
         If checkTechPWD("") Then
             BacTest.IP.Text = strAddrIP
             BacTest.Show()

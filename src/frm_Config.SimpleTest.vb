@@ -132,8 +132,8 @@ Partial Public Class frm_Config
         BacTest.PortNum.Text = txtPort.Text
 
         Dim bln_WhoIsGlobal As Boolean
-        Dim bln_WhoIsShort As Boolean
-        Dim bln_WhoIsLong As Boolean
+        Dim bln_WhoIsSadr As Boolean
+        Dim bln_WhoIsDadr As Boolean
 
         If cbxWhoGlobal.CheckState = CheckState.Checked Or cbxWhoGlobal.Checked = True Then
             bln_WhoIsGlobal = True
@@ -141,17 +141,17 @@ Partial Public Class frm_Config
             bln_WhoIsGlobal = False
         End If
         If USEDADR.CheckState = CheckState.Checked Or USEDADR.Checked = True Then
-            bln_WhoIsLong = True
+            bln_WhoIsDadr = True
         Else
-            bln_WhoIsLong = False
+            bln_WhoIsDadr = False
         End If
         If UseSADR.CheckState = CheckState.Checked Or UseSADR.Checked = True Then
-            bln_WhoIsShort = True
+            bln_WhoIsSadr = True
         Else
-            bln_WhoIsShort = False
+            bln_WhoIsSadr = False
         End If
 
-        Call BacTest.sendWhoIs(bln_WhoIsGlobal, bln_WhoIsLong, bln_WhoIsShort)
+        Call BacTest.sendWhoIs(bln_WhoIsGlobal, bln_WhoIsDadr, bln_WhoIsSadr)
 
         ' The vendor label is only filled after Who-Is gets a reply, so the name lookup is skipped
         ' when no device answered.
@@ -472,7 +472,7 @@ Partial Public Class frm_Config
 #End Region
 
 #Region "Text"
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbout.Click
+    Private Sub btnAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbout.Click
         rtbText.Clear()
         rtbText.SelectionAlignment = HorizontalAlignment.Center
         rtbText.SelectionColor = Color.Blue
