@@ -26,7 +26,6 @@ Public Class MyMsgForm
     Public FIDText As String = ""
 
     Delegate Sub SetTextCallback()
-    Dim LLMHStat As Boolean
 
     ''' <summary>
     ''' Shown without ShowDialog, closing is cancelled and the form is only hidden, so the instance

@@ -339,13 +339,11 @@ Partial Public Class frm_Config
 #Region "Object View"
     Private Sub lvwObjectBACnet_DrawColumnHeader(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawListViewColumnHeaderEventArgs) Handles lvwObjectBACnet.DrawColumnHeader
         Dim g As Graphics = e.Graphics
-        Dim HeaderFont = New Font(e.Font, FontStyle.Bold)
         Dim brBrush As New SolidBrush(TabCol) 'setup brush color
         brBrush.Color = TabCol
         ' The header text is drawn in the tab colour, offset 2 pixels from the header corner.
         g.DrawString(e.Header.Text, e.Font, brBrush, e.Bounds.X + 2, e.Bounds.Y + 2)
         brBrush.Dispose()
-        HeaderFont.Dispose()
     End Sub
 
     Private Sub lvwObjectBACnet_DrawItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawListViewItemEventArgs) Handles lvwObjectBACnet.DrawItem
@@ -430,23 +428,16 @@ Partial Public Class frm_Config
     End Sub
 
     Private Sub writePropertyRequest(ByVal strValue As Single, ByVal bacType As Char)
-        Dim comVAL As Boolean, comERR As Boolean
         Dim AppString As String = ""
-        comERR = False
 
         Dim StatusFlag As Boolean = False
-        Dim CodeBase As Integer = 0
 
         Select Case bacType
             Case "A" 'AV, AO, ADC
                 AppString = AssembleWriteProperty(txtObjectID.Text, strValue, Convert.ToInt64(txtObjType.Text), 8, StatusFlag)
-                comERR = True
-                CodeBase = CodeBase + 200
 
             Case "B" 'BV, BO
                 AppString = AssembleWriteProperty(txtObjectID.Text, strValue, Convert.ToInt64(txtObjType.Text), 8, StatusFlag)
-                comERR = True
-                CodeBase = CodeBase + 30
 
         End Select
 
@@ -460,7 +451,7 @@ Partial Public Class frm_Config
             txtCommStatus.Text = "Data Received"
             Me.Refresh()
             displayRecieve(ProxyApplicationString)
-            comVAL = BacTest.GetBacnetString(ProxyApplicationString, True)
+            BacTest.GetBacnetString(ProxyApplicationString, True)
 
         End If
         ' The object is read back after the write so the display shows the value the card now
@@ -621,13 +612,11 @@ Partial Public Class frm_Config
 #Region "EXTRA TAB"
     Private Sub tabNetwork_DrawItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles tabNetwork.DrawItem
         Dim g As Graphics = e.Graphics
-        Dim HeaderFont = New Font(e.Font, FontStyle.Bold)
         Dim brBrush As New SolidBrush(TabCol) 'setup brush color
         brBrush.Color = TabCol
         ' Tab labels are owner-drawn in TabCol at the same 2-pixel offset as the list headers.
         g.DrawString(tabNetwork.TabPages(e.Index).Text, e.Font, brBrush, e.Bounds.X + 2, e.Bounds.Y + 2)
         brBrush.Dispose()
-        HeaderFont.Dispose()
     End Sub
 
     Private Sub MyTabClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabNetwork.SelectedIndexChanged
